@@ -1,0 +1,56 @@
+Partial Class Form1
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Dial1 As System.Windows.Forms.OpenFileDialog
+    Friend WithEvents MenuStrip1 As System.Windows.Forms.MenuStrip
+    Friend WithEvents ArchivoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SalirToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AbrirProyectoExistenteToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SalvarProyectoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents NuevoProyectoToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents AyudaToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AyudaToolStripMenuItem1 As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents AcercaDeWELTEZOInundaciónToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents DialSave As System.Windows.Forms.SaveFileDialog
+    Friend WithEvents picMapa As System.Windows.Forms.PictureBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents NuevoToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AbrirToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents GuardarToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStripSeparator As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents Ejecutar As System.Windows.Forms.ToolStripButton
+    Friend WithEvents toolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ToolStripButton1 As System.Windows.Forms.ToolStripButton
+    Friend WithEvents AyudaToolStripButton As System.Windows.Forms.ToolStripButton
+    Friend WithEvents TabControlInundacion As System.Windows.Forms.TabControl
+    Friend WithEvents TabPageSimplificada As System.Windows.Forms.TabPage
+    Friend WithEvents gBoxDibujo As System.Windows.Forms.GroupBox
+    Friend WithEvents optDibPais As System.Windows.Forms.CheckBox
+    Friend WithEvents optDibFN As System.Windows.Forms.CheckBox
+    Friend WithEvents cmdDibujar As System.Windows.Forms.Button
+    Friend WithEvents optDibZona As System.Windows.Forms.CheckBox
+    Friend WithEvents txtPolPais As System.Windows.Forms.TextBox
+    Friend WithEvents Label4 As System.Windows.Forms.Label
+    Friend WithEvents txtMDE As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents btnCancelar As System.Windows.Forms.Button
+    Friend WithEvents btnCalcular As System.Windows.Forms.Button
+    Friend WithEvents txtAMERes As System.Windows.Forms.TextBox
+    Friend WithEvents TabPageDetallada As System.Windows.Forms.TabPage
+    Friend WithEvents GroupBox3 As System.Windows.Forms.GroupBox
+    Friend WithEvents optDibTopoDet As System.Windows.Forms.CheckBox
+    Friend WithEvents optDibPtos As System.Windows.Forms.CheckBox
+    Friend WithEvents optDibCuenca As System.Windows.Forms.CheckBox
+    Friend WithEvents optDibTopo As System.Windows.Forms.CheckBox
+    Friend WithEvents optDibCauce As System.Windows.Forms.CheckBox
+    Friend WithEvents txtAME As System.Windows.Forms.TextBox
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents txtFN As System.Windows.Forms.TextBox
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents lblAvances As System.Windows.Forms.Label
+    Friend WithEvents ProgressBar2 As System.Windows.Forms.ProgressBar
+    Friend WithEvents ProgressBar1 As System.Windows.Forms.ProgressBar
+    Friend WithEvents optDibPaisDet As System.Windows.Forms.CheckBox
+End Class
