@@ -66,4 +66,25 @@ Module Unico
         FormatoHora = Horas & ":" & Format(Minutos, "00") & ":" & Format(Segundos, "00")
     End Function
 
+    ''' <summary>
+    ''' Start: MonitorSOLRIDOR.exe /TMR <seconds> /LOG <file>. Every /TMR seconds it appends the time
+    ''' elapsed since Inicio to the log, until the caller kills it.
+    ''' </summary>
+    Public Sub Main()
+        Dim Args = My.Application.CommandLineArgs
+        Dim Intervalo As Single = 30
+        For i As Integer = 0 To Args.Count - 2
+            Select Case UCase(Args(i))
+                Case "/TMR"
+                    Intervalo = Val(Args(i + 1))
+                Case "/LOG"
+                    NomFileLog = Args(i + 1)
+            End Select
+        Next
+        Do
+            Retardo(Intervalo, True)
+            AgregarDatoLog(FormatoHora(Now.Subtract(Inicio).TotalSeconds))
+        Loop
+    End Sub
+
 End Module
