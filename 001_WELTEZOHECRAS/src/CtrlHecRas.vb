@@ -346,7 +346,7 @@ Public Class CtrlHecRas
     ''' is resized without Preserve whenever its upper bound differs from nEscenarios, which drops
     ''' earlier entries, so nEscenarios must stay the same across a series.
     ''' </summary>
-    Public Function EjecutarUnsteadyFlow(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMETarget As AMENormal, ByVal Datos As DatosEscenario, ByVal md As MetaDatosCAPRA, Optional ByVal AMEFileName As String = "", Optional ByVal NomFileLog As String = "") As ArrayList
+    Public Function EjecutarUnsteadyFlow(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMETarget As AMENormal, ByVal Datos As DatosEscenario, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA, Optional ByVal AMEFileName As String = "", Optional ByVal NomFileLog As String = "") As ArrayList
 
         Dim Errors As New ArrayList
 
@@ -379,7 +379,7 @@ Public Class CtrlHecRas
 
     End Function
 
-    Public Function EjecutarSteadyFlow(ByVal md As MetaDatosCAPRA, Optional ByVal AMEFileName As String = "", Optional ByVal NomFileLog As String = "") As ArrayList
+    Public Function EjecutarSteadyFlow(ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA, Optional ByVal AMEFileName As String = "", Optional ByVal NomFileLog As String = "") As ArrayList
 
         Dim Errors As New ArrayList
 
@@ -520,7 +520,7 @@ Public Class CtrlHecRas
     ''' the scenario grids to AMETarget, which the caller opens and closes. Escenario runs from 1 to
     ''' nEscenarios.
     ''' </summary>
-    Private Function ExtraeResultadosUnsteady(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMEFileNAme As String, ByVal AMETarget As AMENormal, ByVal md As MetaDatosCAPRA) As ArrayList
+    Private Function ExtraeResultadosUnsteady(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMEFileNAme As String, ByVal AMETarget As AMENormal, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
 
         Dim NumeroTiempos As Integer
         Dim total As Integer
@@ -739,7 +739,7 @@ Public Class CtrlHecRas
     ''' to a new file at AMEFileNAme, opened and closed here. mvarDatosAME must hold entries
     ''' 1..nTotalProfiles, as set by ArmaArchivoPerfiles.
     ''' </summary>
-    Private Function ExtraeResultados(ByVal AMEFileNAme As String, ByVal md As MetaDatosCAPRA) As ArrayList
+    Private Function ExtraeResultados(ByVal AMEFileNAme As String, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
 
         Dim total As Integer
 

@@ -1,0 +1,143 @@
+Public Class CtrlHecRasTests
+
+    Public Sub New()
+        PreparaDominio()
+    End Sub
+
+    Private Shared Function Inicializado(ByVal Proyecto As String, ByVal Metodo As String, Optional ByVal Escenarios As Integer = 0) As CtrlHecRas
+        Dim Hec As New CtrlHecRas
+        Assert.Empty(Hec.Inicializa(Proyecto, 40, 30, "WGS84", "North", 14, Metodo, Escenarios))
+        Return Hec
+    End Function
+
+    ' Geographic point of UTM (x, y) of the sample project, zone 14 north, through the grid header
+    ' that CtrlHecRas builds over the project's limits.
+    Private Shared Function Geo(ByVal Hec As CtrlHecRas, ByVal x As Double, ByVal y As Double) As PointType
+        Dim Utm As BoundingBox = Hec.Limites(False)
+        Dim Grados As BoundingBox = Hec.Limites(True)
+        Return New PointType(Grados.Xmin + (x - Utm.Xmin) / Utm.Ancho * Grados.Ancho, Grados.Ymin + (y - Utm.Ymin) / Utm.Alto * Grados.Alto, 0)
+    End Function
+
+    <Fact>
+    Public Sub InicializaReadsTheProjectOrListsWhatIsWrong()
+        Dim Proyecto As String = CopiaProyecto("Permanente")
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "Hidrometrico")
+        Assert.True(Hec.EstaInicializada)
+        Assert.Equal(1, Hec.CuentaPuntosEntrada())
+        Dim Utm As BoundingBox = Hec.Limites(False)
+        Assert.Equal({500000.0, 500328.0, 2000000.0, 2000200.0}, {Utm.Xmin, Utm.Xmax, Utm.Ymin, Utm.Ymax})
+        Dim Cabecera As GridHeader = Hec.ScenarioGridHeader
+        Assert.Equal({40.0, 30.0}, {Cabecera.Nx, Cabecera.Ny})
+        Assert.Equal(-99.0, Cabecera.Xlo, 6)
+        Assert.InRange(Cabecera.Ylo, 18.08, 18.1)
+
+        Dim Textos As New RecursosIdiomas
+        Dim Errores As ArrayList = New CtrlHecRas().Inicializa(Proyecto, 0, 30, "WGS84", "Up", 61, "Hidrometrico", 0)
+        Assert.Equal({Textos.ErrorNx, Textos.InvalidHemis, Textos.InvalidZoneUTM}, Errores.ToArray())
+        Assert.Equal({Textos.InexistentFlow}, New CtrlHecRas().Inicializa(Proyecto, 40, 30, "WGS84", "North", 14, "HMS", 1).ToArray())
+    End Sub
+
+    <Fact>
+    Public Sub GeographicPointGoesToUtm()
+        Dim Hec As CtrlHecRas = Inicializado(CopiaProyecto("Permanente"), "Hidrometrico")
+        Dim Utm As PointType = Hec.TransformaGEOaUTM(New PointType(-99, 18, 0))
+        Assert.Equal(500000.0, Utm.x, 1)
+        Assert.InRange(Utm.y, 1990180.0, 1990191.0)
+    End Sub
+
+    ' The hydrometric job: two flows as steady profiles, HEC-RAS, depth grids to an .ame.
+    <Fact>
+    Public Sub SteadyRunFloodsMoreGroundForTheLargerFlow()
+        Dim Proyecto As String = CopiaProyecto("Permanente")
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "Hidrometrico")
+        Dim Escenarios(2) As DatosEscenario
+        Escenarios(1) = New DatosEscenario With {.Nombre = "Escenario 1", .Frec = 0.1, .Gasto = 50}
+        Escenarios(2) = New DatosEscenario With {.Nombre = "Escenario 2", .Frec = 0.01, .Gasto = 250}
+        Hec.ArmaArchivoPerfiles(Escenarios)
+        Dim Flujo As String = File.ReadAllText(Path.ChangeExtension(Proyecto, ".f01"))
+        Assert.Contains("Number of Profiles= 2", Flujo)
+        Assert.Contains("Profile Names=Escenario 1,Escenario 2", Flujo)
+
+        Dim Resultado As String = Path.ChangeExtension(Proyecto, ".ame")
+        Assert.Empty(Hec.EjecutarSteadyFlow(Metadatos("Flood depth"), Resultado, Path.ChangeExtension(Proyecto, ".log")))
+
+        Dim Ame As New AMENormal
+        Assert.True(Ame.OpenRead(Resultado))
+        Assert.Equal(TipoAmenaza.Hidrogeologica, Ame.HazardType)
+        Assert.Equal({"Escenario 1", "Escenario 2"}, {Ame.ScenarioName(1), Ame.ScenarioName(2)})
+        Assert.Equal(0.01, Ame.Frequency(2))
+        ' Between the first two sections: the channel bottom (station 100), a floodplain point 2.8 m
+        ' above it (station 70) and the top of the bank (station 5).
+        Dim Cauce As PointType = Geo(Hec, 500050, 2000100)
+        Dim Llanura As PointType = Geo(Hec, 500050, 2000130)
+        Dim Orilla As PointType = Geo(Hec, 500050, 2000195)
+        Dim Tirante1 As Double = Ame.GetIntensidad(1, 1, 1, Cauce, TipoInterpolacion.porCelda)
+        Dim Tirante2 As Double = Ame.GetIntensidad(2, 1, 1, Cauce, TipoInterpolacion.porCelda)
+        Assert.InRange(Tirante1, 1.0, 2.5)
+        Assert.True(Tirante2 > Tirante1 + 1)
+        Assert.Equal(0.0, Ame.GetIntensidad(1, 1, 1, Llanura, TipoInterpolacion.porCelda))
+        Assert.True(Ame.GetIntensidad(2, 1, 1, Llanura, TipoInterpolacion.porCelda) > 0)
+        Assert.Equal(0.0, Ame.GetIntensidad(2, 1, 1, Orilla, TipoInterpolacion.porCelda))
+        Assert.Equal(0.4 * Tirante2, Ame.GetIntensidad(2, 1, 2, Cauce, TipoInterpolacion.porCelda), 5)
+        Ame.Close()
+    End Sub
+
+    <Fact>
+    Public Sub RunWithoutInicializaIsRefused()
+        Assert.Equal({New RecursosIdiomas().ProjectNotInitiated}, New CtrlHecRas().EjecutarSteadyFlow(Metadatos("Flood depth")).ToArray())
+    End Sub
+
+    ' The HEC-HMS job, one inflow point: the unsteady run adds its scenario to the caller's open file.
+    <Fact>
+    Public Sub UnsteadyRunAddsItsScenarioWithResidenceTime()
+        Dim Proyecto As String = CopiaProyecto("NoPermanente")
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "HMS", 1)
+        Dim Md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA = Metadatos("Flood depth", "Residence time of the flood")
+        Dim Resultado As String = Path.ChangeExtension(Proyecto, ".ame")
+        Dim Ame As New AMENormal(TipoAmenaza.AMEG_NIVEL_INUNDACION_DETALLADO, 2, 2, TipoDistribucion.D_No_Varia, TipoVariable.VAR_RANDPER_ESC_NIVEL_INUND, Md)
+        Ame.OpenWrite(Resultado)
+        Dim Datos As New DatosEscenario With {.Nombre = "Tormenta 1", .Frec = 0.02}
+        Assert.Empty(Hec.EjecutarUnsteadyFlow(1, 1, Ame, Datos, Md, Resultado, Path.ChangeExtension(Proyecto, ".log")))
+        Ame.Close()
+
+        Assert.True(Ame.OpenRead(Resultado))
+        Assert.Equal(1, Ame.NumScenarios)
+        Assert.Equal("Tormenta 1", Ame.ScenarioName(1))
+        Dim Cauce As PointType = Geo(Hec, 500150, 2000100)
+        Assert.InRange(Ame.GetIntensidad(1, 1, 1, Cauce, TipoInterpolacion.porCelda), 3.0, 4.5)
+        ' The channel stays wet for the whole 25-hour hydrograph.
+        Assert.True(Ame.GetIntensidad(1, 2, 1, Cauce, TipoInterpolacion.porCelda) >= 24)
+        Ame.Close()
+    End Sub
+
+    ' The HEC-HMS job's rewriting of the HEC-RAS plan and unsteady flow files.
+    <Fact>
+    Public Sub UnsteadyFilesAreRewrittenToReadHmsResults()
+        Dim Proyecto As String = CopiaProyecto("NoPermanente")
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "HMS", 1)
+        Dim Puntos As New ArrayList
+        Hec.CreaListaPtosEntradaCaudal(Puntos)
+        Assert.Equal({"Rio Ejemplo     ,Tramo 1         ,400     ,       "}, Puntos.ToArray())
+
+        Hec.ArmaArchivosUnsteady("C:\hms\res.dss", "//B1/FLOW//1HOUR/RUN:R1/", 3, "February", "13:00")
+        Dim Plan As String = File.ReadAllText(Path.ChangeExtension(Proyecto, ".p01"))
+        Assert.Contains("Simulation Date=01FEB2014,01:00,03FEB2014,13:00", Plan)
+        Assert.Contains("Run UNet= 1 ", Plan)
+        Dim Flujo() As String = File.ReadAllLines(Path.ChangeExtension(Proyecto, ".u01"))
+        Assert.Contains("Flow Hydrograph= 0 ", Flujo)
+        Assert.Contains("DSS File=C:\hms\res.dss", Flujo)
+        Assert.Contains("DSS Path=//B1/FLOW//1HOUR/RUN:R1/", Flujo)
+        Assert.Single(Flujo, "Use DSS=True")
+
+        Dim Matriz(1, 0) As String
+        Matriz(0, 0) = CStr(Puntos(0))
+        Matriz(1, 0) = "//B2/FLOW//1HOUR/RUN:R1/"
+        Hec.ArmaArchivosUnsteady2oMASEntradas("C:\hms\res2.dss", Matriz, 4, "March", "01:00")
+        Flujo = File.ReadAllLines(Path.ChangeExtension(Proyecto, ".u01"))
+        Assert.Contains("DSS File=C:\hms\res2.dss", Flujo)
+        Assert.Contains("DSS Path=//B2/FLOW//1HOUR/RUN:R1/", Flujo)
+        Assert.Contains("Friction Slope=0.002,0", Flujo)
+        Assert.Contains("Simulation Date=01FEB2014,01:00,04MAR2014,01:00", File.ReadAllText(Path.ChangeExtension(Proyecto, ".p01")))
+    End Sub
+
+End Class
