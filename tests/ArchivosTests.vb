@@ -1,9 +1,5 @@
 Public Class ArchivosTests
 
-    Private Shared Function Temporal(ByVal Extension As String) As String
-        Return Path.Combine(Path.GetTempPath(), "prueba_" & Guid.NewGuid().ToString("N") & Extension)
-    End Function
-
     ' 3 × 2 nodes over x 0..20, y 0..10, value = x + 100·y.
     Private Shared Function Rampa() As ModGRN
         Dim Malla As New ModGRN(TipoVariable.Z_var, 3, 2, 0, 20, 0, 10, 0, 0)

@@ -71,8 +71,8 @@ Public Class Flood2D
         ReDim V(Nx, Ny)
         Dim st As New Status
         Dim TRef As Double = 0
-        Dim temp0 As Double = Timer
-        Dim tNow As Double = Timer
+        Dim temp0 As Double = DateAndTime.Timer
+        Dim tNow As Double = DateAndTime.Timer
         Dim GastoPico As Double = Math.Abs(Me.GetGastoPico())
         Dim VolAcumuladoEnt As Double = 0
         Dim VolAcumuladoCont As Double = 0
@@ -91,7 +91,7 @@ Public Class Flood2D
                     FactorG = 0
                 End If
                 VolAcumuladoEnt += FactorG * GastoPico * Dt
-                TRef = Timer
+                TRef = DateAndTime.Timer
                 H.Initialize()
                 U.Initialize()
                 V.Initialize()
@@ -106,9 +106,9 @@ Public Class Flood2D
                     V(p.I, p.J) = Me.GetV1(p.I, p.J, DefManning)
                     If V(p.I, p.J) <> 0 Then Me.AgregaNuevoMojado(p.I, p.J) : Me.AgregaNuevoMojado(p.I, p.J + 1)
                 Next
-                st.TiempoVelocidad += Timer - TRef
+                st.TiempoVelocidad += DateAndTime.Timer - TRef
 
-                TRef = Timer
+                TRef = DateAndTime.Timer
                 NewMojados = New ArrayList
                 VolNeg = 0
                 For m = 1 To VecMojados.Count
@@ -140,9 +140,9 @@ Public Class Flood2D
                     If B <> 0 Then Me.AgregaNuevoMojado(p.I + 1, p.J) : Me.AgregaNuevoMojado(p.I - 1, p.J) : Me.AgregaNuevoMojado(p.I, p.J + 1) : Me.AgregaNuevoMojado(p.I, p.J - 1)
                     Me.MaxH.SetZValue(p.I, p.J, Math.Max(B, Me.MaxH.GetZ(p.I, p.J)))
                 Next
-                st.TiempoTirante += Timer - TRef
+                st.TiempoTirante += DateAndTime.Timer - TRef
 
-                TRef = Timer
+                TRef = DateAndTime.Timer
                 H0.Initialize()
                 U0.Initialize()
                 V0.Initialize()
@@ -181,10 +181,10 @@ Public Class Flood2D
                     eA = Dt / 2 / DxEnMetros
                     eB = Dt / 2 / DyEnMetros
                 End If
-                st.TiempoCiCf += Timer - TRef
-                st.TiempoTranscurrido = Timer - temp0
-                st.TiempoEtapa = Timer - tNow
-                TRef = Timer
+                st.TiempoCiCf += DateAndTime.Timer - TRef
+                st.TiempoTranscurrido = DateAndTime.Timer - temp0
+                st.TiempoEtapa = DateAndTime.Timer - tNow
+                TRef = DateAndTime.Timer
                 ' Progress is raised only after more than Me.TRef seconds of wall-clock time. The
                 ' local TRef shadows the field, so Me. is required here.
                 If st.TiempoEtapa > Me.TRef Then
@@ -196,9 +196,9 @@ Public Class Flood2D
                     st.NumMojados = VecMojados.Count
                     My.Application.DoEvents()
                     RaiseEvent Avance(st)
-                    tNow = Timer
+                    tNow = DateAndTime.Timer
                 End If
-                st.TiempoDibujo += Timer - TRef
+                st.TiempoDibujo += DateAndTime.Timer - TRef
                 Tact = Tact + Dt
                 My.Application.DoEvents()
                 ' The flag is cleared so a later run is not cancelled at once. After Exit Do the
@@ -206,7 +206,7 @@ Public Class Flood2D
                 If cancelProcess Then cancelProcess = False : Errores.Add("Process canceled by user") : Exit Do
             Loop While Tact <= Tmax
 
-            st.TiempoTranscurrido = Timer - temp0
+            st.TiempoTranscurrido = DateAndTime.Timer - temp0
             st.Continuidad = Continuidad / (VolAcumuladoEnt + 1.0E-40)
             st.Avance = 1
             st.SumaHNegativos = VolNeg

@@ -567,25 +567,25 @@ Partial Public Class Form1
             Dim Inten As New ModGRN(TipoVariable.GridInundacion)
 
             If Tirante_rbtn.Checked Then
-                If Trim(md.mvarIntensidades.Item(0).Descripcion) = "Flood depth" Then
+                If Trim(md.mvarIntensidades(0).Descripcion) = "Flood depth" Then
                     Inten = numA.GetIntensityGRN(Img, 1, 1)
                 End If
             End If
 
             If VelMedia_rbtn.Checked Then
-                If Trim(md.mvarIntensidades.Item(0).Descripcion) = "Flow mean velocity" Then
+                If Trim(md.mvarIntensidades(0).Descripcion) = "Flow mean velocity" Then
                     Inten = numA.GetIntensityGRN(Img, 1, 1)
-                ElseIf Trim(md.mvarIntensidades.Item(1).Descripcion) = "Flow mean velocity" Then
+                ElseIf Trim(md.mvarIntensidades(1).Descripcion) = "Flow mean velocity" Then
                     Inten = numA.GetIntensityGRN(Img, 2, 1)
                 End If
             End If
 
             If TiempoResid_rbtn.Checked Then
-                If Trim(md.mvarIntensidades.Item(0).Descripcion) = "Residence time of the flood" Then
+                If Trim(md.mvarIntensidades(0).Descripcion) = "Residence time of the flood" Then
                     Inten = numA.GetIntensityGRN(Img, 1, 1)
-                ElseIf Trim(md.mvarIntensidades.Item(1).Descripcion) = "Residence time of the flood" Then
+                ElseIf Trim(md.mvarIntensidades(1).Descripcion) = "Residence time of the flood" Then
                     Inten = numA.GetIntensityGRN(Img, 2, 1)
-                ElseIf Trim(md.mvarIntensidades.Item(2).Descripcion) = "Residence time of the flood" Then
+                ElseIf Trim(md.mvarIntensidades(2).Descripcion) = "Residence time of the flood" Then
                     Inten = numA.GetIntensityGRN(Img, 3, 1)
                 End If
             End If

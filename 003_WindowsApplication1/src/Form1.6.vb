@@ -221,7 +221,7 @@ Partial Public Class Form1
 
                 ' The geographic bounds of the detailed output come from the HEC-RAS model, not
                 ' from the rainfall or terrain grids.
-                Dim CuadroExtremos As BoundingBox = Hec.get_Limites(True)
+                Dim CuadroExtremos As BoundingBox = Hec.Limites(True)
                 Metadatos.NorthBound = CuadroExtremos.Ymax
                 Metadatos.SouthBound = CuadroExtremos.Ymin
                 Metadatos.WestBound = CuadroExtremos.Xmin

@@ -26,6 +26,7 @@ Partial Public Class Form1
             End If
             'deshabilita todo el form
             Me.Enabled = False
+            CargandoProyectoExistente = True
             Application.DoEvents()
             Me.Cursor = Cursors.WaitCursor
 
@@ -175,6 +176,7 @@ Partial Public Class Form1
         Finally
             ' The file is closed in Finally, so a failed read does not keep the file number open.
             FileClose(Arch)
+            CargandoProyectoExistente = False
         End Try
 
         'Rehabilita El form
