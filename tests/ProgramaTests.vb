@@ -25,4 +25,31 @@ Public Class ProgramaTests
         Directory.Delete(Carpeta, True)
     End Sub
 
+    ' /PR /ESCINI /ESCFIN /RUN with a hydrometric project: the coefficient-of-variation box is the
+    ' only question (Enter keeps 0.4); the result and the log are written beside each other.
+    <Fact>
+    Public Sub CommandLineRunWritesTheResultAndTheLog()
+        PreparaDominio()
+        Dim Prj As String = CopiaProyecto("Permanente")
+        Dim Carpeta As String = Path.GetDirectoryName(Prj)
+        Dim Resultado As String = Path.Combine(Carpeta, "Resultado.ame")
+        Dim Proyecto As String = Path.Combine(Carpeta, "Proyecto.dat")
+        File.WriteAllLines(Proyecto, {Prj, "", Resultado, "14", "North", "WGS84", "40", "30", "Detallada", "Hidrometrico", "2", CurvaDeGastos()})
+        Dim Programa As Process = Process.Start(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WindowsApplication1.exe"), "/PR """ & Proyecto & """ /ESCINI 1 /ESCFIN 2 /RUN")
+        Process.Start("xdotool", "search --sync --name ""Coefficient of variation"" windowfocus --sync sleep 1 key Return").WaitForExit(60000)
+        Dim Log As String = Path.Combine(Carpeta, "LogCom.log")
+        Dim Limite As DateTime = Now.AddSeconds(60)
+        While Not (File.Exists(Log) AndAlso File.ReadAllText(Log).Contains("ARCHIVO RESULTADO")) AndAlso Now < Limite
+            Threading.Thread.Sleep(500)
+        End While
+        Programa.Kill()
+        Dim Texto As String = File.ReadAllText(Log)
+        Assert.Contains("[" & WindowsApplication1.My.Resources.processOK & "][0]", Texto)
+        Assert.Contains("ARCHIVO RESULTADO: " & Resultado, Texto)
+        Dim Ame As New AMENormal
+        Assert.True(Ame.OpenRead(Resultado))
+        Assert.Equal(2, Ame.NumScenarios)
+        Ame.Close()
+    End Sub
+
 End Class

@@ -9,7 +9,12 @@ Module Ventanas
 
     Private ReadOnly Relojes As New List(Of Timer)
 
+    ''' <summary>
+    ''' Builds and shows the main window, with the pointer moved to the screen's far corner first:
+    ''' Mono's tooltips, shown when the pointer enters a box, can hang when tests change threads.
+    ''' </summary>
     Function AbreVentana() As Form1
+        Cursor.Position = New Drawing.Point(Screen.PrimaryScreen.Bounds.Right - 1, Screen.PrimaryScreen.Bounds.Bottom - 1)
         Dim Ventana As New Form1
         Ventana.Show()
         Application.DoEvents()
@@ -60,6 +65,9 @@ Module Ventanas
                    CType(Dialogo.AcceptButton, Button).PerformClick()
                End Sub
     End Function
+
+    ''' <summary>Answer that accepts a dialog as it stands (its OK button).</summary>
+    Public ReadOnly Acepta As Action(Of Form) = Sub(Dialogo) CType(Dialogo.AcceptButton, Button).PerformClick()
 
     ''' <summary>
     ''' Answer that adds the window's texts (its title, its controls' texts, and the message of a

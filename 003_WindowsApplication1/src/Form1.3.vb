@@ -283,7 +283,7 @@ Partial Public Class Form1
                     Else
                         Dim ErroresCurvasGasto As ArrayList = LeeCurvaGastos(txtCurvaGasto.Text)
                         If ErroresCurvasGasto.Count > 0 Then
-                            Errores.Add(ErroresCurvasGasto)
+                            Errores.AddRange(ErroresCurvasGasto)
                         End If
                     End If
                 End If
@@ -386,9 +386,8 @@ Partial Public Class Form1
         Dim PuntosDibujados As Boolean = False
         Dim TempHead As New GridHeader
         If optDibZonaDet.Checked Then
-            ' The HMS rain file is preferred whenever its option is enabled. The rational one is
-            ' used only when HMS is disabled.
-            If MetHMS_btn.Enabled Then
+            ' The rain file of the chosen method, HMS or rational, gives the points.
+            If MetHMS_btn.Checked Then
                 If Not (txtAMEHMSDet.Text = "Empty" Or txtAMEHMSDet.Text = "" Or Not My.Computer.FileSystem.FileExists(txtAMEHMSDet.Text)) Then
                     Dim AMEls As New AMENormal
                     AMEls.OpenRead(txtAMEHMSDet.Text)
@@ -398,7 +397,7 @@ Partial Public Class Form1
                     TempHead = AMEls.CurrentScenarioGridHeader(1, 1)
                     BBox.JoinWith(TempHead.ToBoundingBox())
                 End If
-            ElseIf MetRacional_btn.Enabled Then
+            ElseIf MetRacional_btn.Checked Then
                 If Not (txtAMEDet.Text = "Empty" Or txtAMEDet.Text = "" Or Not My.Computer.FileSystem.FileExists(txtAMEDet.Text)) Then
                     Dim AMEls As New AMENormal
                     AMEls.OpenRead(txtAMEDet.Text)

@@ -49,7 +49,11 @@ Partial Public Class Form1
             For i = 1 To TXTError.Count
                 MessageBoxText = MessageBoxText & TXTError.Item(i - 1).ToString & vbNewLine
             Next
-            MsgBox(MessageBoxText, MsgBoxStyle.Critical, My.Resources.processEndWithErrors)
+            If RunCom Then
+                PescaEventoHec(0, MessageBoxText)
+            Else
+                MsgBox(MessageBoxText, MsgBoxStyle.Critical, My.Resources.processEndWithErrors)
+            End If
         Else
 
             AmeCalculado = False
@@ -479,7 +483,7 @@ Partial Public Class Form1
 
                 ' Se crea un archivo "control" modificado
                 Dim STRWControl As StreamWriter = New StreamWriter(ControlPath)
-                STRWControl.WriteLine("Control:" & Control)
+                STRWControl.WriteLine("Control: " & Control)
                 STRWControl.WriteLine(Description)
                 STRWControl.WriteLine(LastModifDay)
                 STRWControl.WriteLine(LastModifTime)
