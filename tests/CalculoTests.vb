@@ -53,7 +53,12 @@ Public Class CalculoTests
         Ame.Close()
         Assert.True(Ventana.NumericUpDown1.Enabled)
         Assert.Equal(3D, Ventana.NumericUpDown1.Maximum)
-        Assert.NotNull(Ventana.picMapa.Image)
+        ' The deepest cells of scenario 1, then the fastest ones, take the top colour of the map.
+        Dim Rojo As Integer = Drawing.Color.Red.ToArgb()
+        Dim Pinta As Func(Of Boolean) = Function() Enumerable.Range(0, Ventana.picMapa.Width).Any(Function(x) Enumerable.Range(0, Ventana.picMapa.Height).Any(Function(y) CType(Ventana.picMapa.Image, Drawing.Bitmap).GetPixel(x, y).ToArgb() = Rojo))
+        Assert.True(Pinta())
+        Ventana.VelMedia_rbtn.Checked = True
+        Assert.True(Pinta())
         Libera(Ventana)
     End Sub
 
@@ -79,6 +84,8 @@ Public Class CalculoTests
                                                      Dim Tr As Double = CDbl(Unitario.Tr_tbx.Text)
                                                      Unitario.Tp_tbx.Text = "1.5"
                                                      Hidrograma.AddRange({Tr, CDbl(Unitario.Tb_tbx.Text), Unitario.Hidrograma_zed.GraphPane.CurveList(0).Points(1).X})
+                                                     Unitario.Tb_tbx.Text = CStr(Hidrograma(1) + 1)
+                                                     Hidrograma.Add(CDbl(Unitario.Tr_tbx.Text))
                                                      Unitario.AceptarHidro_btn.PerformClick()
                                                  End Sub, Lee(Textos))
         Ventana.btnCalcularDet.PerformClick()
@@ -87,7 +94,8 @@ Public Class CalculoTests
         Assert.Equal(20 / 1057.5, CDbl(Pendiente(2)), 3)
         Assert.Equal(1.5 + Hidrograma(0), Hidrograma(1), 9)
         Assert.Equal(1.5, Hidrograma(2))
-        Assert.Contains("Tb: " & Hidrograma(1), Ventana.ParametrosHidro)
+        Assert.Equal(Hidrograma(0) + 1, Hidrograma(3), 9)
+        Assert.Contains("Tb: " & (Hidrograma(1) + 1), Ventana.ParametrosHidro)
 
         ' Same basin and hydrograph, so the flows keep the ratio of the SCS runoffs of 10 and 20 cm
         ' of rain at curve number 80.
