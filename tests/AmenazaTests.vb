@@ -35,6 +35,7 @@ Public Class AmenazaTests
         Assert.Equal({3.0, 2.0, -99.0, 18.1}, {Leida.Nx, Leida.Ny, Leida.Xlo, Leida.Yhi})
         Lectura.ReadScenario(2)
         Assert.Equal("Escenario 2", Lectura.currentScenarioName)
+        Lectura.GetIntensityGRN(2, 1, 1).Escala(0.1)
         Assert.Equal(3.0, Lectura.GetIntensityGRN(2, 1, 1).GetZ(2, 2))
         Assert.Equal(1.2, Lectura.GetIntensidad(2, 1, 2, New PointType(-98.95, 18.1, 0)), 5)
         Assert.Equal(0.75, Lectura.GetIntensidad(1, 1, 1, New PointType(-98.95, 18.05, 0), Nothing), 5)

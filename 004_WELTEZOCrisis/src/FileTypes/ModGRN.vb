@@ -33,6 +33,13 @@ Namespace WELTEZO.FileTypes
             ReDim mvarZ(nx - 1, ny - 1)
         End Sub
 
+        ''' <summary>A separate copy of the grid, header and values.</summary>
+        Friend Function Copia() As ModGRN
+            Dim Otra As ModGRN = CType(MemberwiseClone(), ModGRN)
+            Otra.mvarZ = CType(mvarZ.Clone(), Single(,))
+            Return Otra
+        End Function
+
         ''' <summary>A copy of the grid's header.</summary>
         Public ReadOnly Property MyGridHeader() As GridHeader
             Get

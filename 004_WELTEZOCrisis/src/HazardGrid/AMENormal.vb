@@ -228,9 +228,13 @@ Namespace WELTEZO.HazardGrid
             Return mvarActual.mvarGrids(Intensidad, Parametro).GetZValue(p, Interpolacion)
         End Function
 
-        ''' <summary>A separate copy of grid (intensity, parameter) of scenario Escenario.</summary>
+        ''' <summary>
+        ''' A separate copy of grid (intensity, parameter) of scenario Escenario; the scenario
+        ''' becomes the current one.
+        ''' </summary>
         Public Function GetIntensityGRN(ByVal Escenario As Integer, ByVal Intensidad As Integer, ByVal Parametro As Integer) As ModGRN
-            Return LeeEscenario(Escenario).mvarGrids(Intensidad, Parametro)
+            If Escenario <> mvarIndiceActual Then ReadScenario(Escenario)
+            Return mvarActual.mvarGrids(Intensidad, Parametro).Copia()
         End Function
 
     End Class
