@@ -45,6 +45,24 @@ Public Class CtrlHecRasTests
         Assert.InRange(Utm.y, 1990180.0, 1990191.0)
     End Sub
 
+    ' The project's corners taken to longitude and latitude by Limites(True) and back by
+    ' TransformaGEOaUTM land where they were, in both hemispheres.
+    <Fact>
+    Public Sub UtmCornersComeBackFromGeographic()
+        Dim Proyecto As String = CopiaProyecto("Permanente")
+        For Each Zona As Object() In {New Object() {"North", 14}, New Object() {"South", 18}}
+            Dim Hec As New CtrlHecRas
+            Assert.Empty(Hec.Inicializa(Proyecto, 40, 30, "WGS84", CStr(Zona(0)), CInt(Zona(1)), "Hidrometrico", 0))
+            Dim Utm As BoundingBox = Hec.Limites(False)
+            Dim Grados As BoundingBox = Hec.Limites(True)
+            Dim Inferior As PointType = Hec.TransformaGEOaUTM(New PointType(Grados.Xmin, Grados.Ymin, 0))
+            Dim Superior As PointType = Hec.TransformaGEOaUTM(New PointType(Grados.Xmax, Grados.Ymax, 0))
+            Assert.Equal(Utm.Ymin, Inferior.y, 0.1)
+            Assert.Equal(Utm.Ymax, Superior.y, 0.1)
+            Assert.Equal(Utm.Xmax, Superior.x, 0.1)
+        Next
+    End Sub
+
     ' The hydrometric job: two flows as steady profiles, HEC-RAS, depth grids to an .ame.
     <Fact>
     Public Sub SteadyRunFloodsMoreGroundForTheLargerFlow()
@@ -105,8 +123,8 @@ Public Class CtrlHecRasTests
         Assert.Equal("Tormenta 1", Ame.ScenarioName(1))
         Dim Cauce As PointType = Geo(Hec, 500150, 2000100)
         Assert.InRange(Ame.GetIntensidad(1, 1, 1, Cauce, TipoInterpolacion.porCelda), 3.0, 4.5)
-        ' The channel stays wet for the whole 25-hour hydrograph.
-        Assert.True(Ame.GetIntensidad(1, 2, 1, Cauce, TipoInterpolacion.porCelda) >= 24)
+        ' The channel is wet at all 25 hourly output times of the 24-hour run, which is its residence time.
+        Assert.Equal(24.0, Ame.GetIntensidad(1, 2, 1, Cauce, TipoInterpolacion.porCelda))
         Ame.Close()
     End Sub
 

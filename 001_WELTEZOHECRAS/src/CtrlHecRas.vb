@@ -592,8 +592,9 @@ Public Class CtrlHecRas
                             End If
                         End If
 
-                        ' NumeroTiempos is the number of output times. It sizes the per-time
-                        ' results and is later passed as nTiempos for the residence-time grid.
+                        ' NumeroTiempos is the number of profiles, the maximum first and then the
+                        ' output times. It sizes the per-time results and is later passed as
+                        ' nTiempos for the residence-time grid.
                         hecras.Output_GetProfiles(NumeroTiempos, UnsteadyProfiles)
 
                         ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady(Escenario).TiempoUnsteady(NumeroTiempos)
@@ -2568,11 +2569,13 @@ Public Class CtrlHecRas
                                         VecTiempos = 0
                                         cont_t = 0
 
-                                        ' Residence time is the longest run of consecutive output
-                                        ' times with positive interpolated depth, multiplied by
-                                        ' the step. Depths 0, 0.2, 0.4, 0.5, 0, 0.1 with Paso 0.25
-                                        ' give a run of 3, which is 0.75 hours.
-                                        For cont_times = 1 To nTiempos
+                                        ' Residence time is the span of the longest run of
+                                        ' consecutive output times with positive interpolated
+                                        ' depth: its length less one, multiplied by the step.
+                                        ' Profile 1 is the maximum, so the output times start at
+                                        ' profile 2. Depths 0, 0.2, 0.4, 0.5, 0, 0.1 with Paso 0.25
+                                        ' give a run of 3, which is 0.5 hours.
+                                        For cont_times = 2 To nTiempos
 
                                             If InterpolaSecciones(Ptest, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc).EscenarioUnsteady(Escenario).TiempoUnsteady(cont_times).Tirante_PointType, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).EscenarioUnsteady(Escenario).TiempoUnsteady(cont_times).Tirante_PointType) > 0 Then
                                                 VecTiempos += 1
@@ -2583,7 +2586,7 @@ Public Class CtrlHecRas
 
                                         Next
 
-                                        GridTiempoResid.SetZValue(tx, ty, cont_t * Paso)
+                                        GridTiempoResid.SetZValue(tx, ty, Math.Max(cont_t - 1, 0) * Paso)
                                     End If
 
                                 Next
@@ -3061,7 +3064,7 @@ Public Class CtrlHecRas
         datos.lambda = datos.deltalambda * (180 / Math.PI) + meridOrg
 
         '--- Calculo de la latitud final
-        datos.fi_final = datos.fi + (1 + (Datum.e2 ^ 2) * Math.Cos(datos.fi) - (3 / 2) * (Datum.e2 ^ 2) * Math.Sin(datos.fi) * Math.Cos(datos.fi) * (datos.tau - datos.fi)) * (datos.tau - datos.fi)
+        datos.fi_final = datos.fi + (1 + (Datum.e2 ^ 2) * (Math.Cos(datos.fi) ^ 2) - (3 / 2) * (Datum.e2 ^ 2) * Math.Sin(datos.fi) * Math.Cos(datos.fi) * (datos.tau - datos.fi)) * (datos.tau - datos.fi)
 
         Dim Res(1) As Double
         Res(0) = datos.lambda
