@@ -62,19 +62,25 @@ Public Class CalculoTests
         Libera(Ventana)
     End Sub
 
+    ''' <summary>Rational method on the steady sample project, with one rain scenario per value of Milimetros.</summary>
+    Private Shared Function PreparaRacional(ByVal Ventana As Form1, ParamArray Milimetros() As Double) As String
+        Dim Proyecto As String = Prepara(Ventana, "Permanente")
+        Dim Carpeta As String = Path.GetDirectoryName(Proyecto)
+        Ventana.MetRacional_btn.Checked = True
+        Ventana.txtAMEDet.Text = Lluvia(Carpeta, TipoAmenaza.AME, Milimetros)
+        Ventana.txtFNDet.Text = NumeroDeCurva(Carpeta)
+        Ventana.txtTopo.Text = Topografia(Carpeta)
+        Ventana.txtCauces.Text = Cauce(Carpeta)
+        Ventana.txtCuencas.Text = CuencaShp(Carpeta)
+        Return Proyecto
+    End Function
+
     ' Rain, curve numbers, topography, river bed and basin give the slope, the unit hydrograph and
     ' one flow per rain scenario, which HEC-RAS turns into the result.
     <Fact>
     Public Sub RationalFlowsFollowTheRainThroughTheUnitHydrograph()
         Dim Ventana As Form1 = AbreVentana()
-        Dim Proyecto As String = Prepara(Ventana, "Permanente")
-        Dim Carpeta As String = Path.GetDirectoryName(Proyecto)
-        Ventana.MetRacional_btn.Checked = True
-        Ventana.txtAMEDet.Text = Lluvia(Carpeta, TipoAmenaza.AME, 100, 200)
-        Ventana.txtFNDet.Text = NumeroDeCurva(Carpeta)
-        Ventana.txtTopo.Text = Topografia(Carpeta)
-        Ventana.txtCauces.Text = Cauce(Carpeta)
-        Ventana.txtCuencas.Text = CuencaShp(Carpeta)
+        Dim Proyecto As String = PreparaRacional(Ventana, 100, 200)
 
         Dim Pendiente As New List(Of String)
         Dim Hidrograma As New List(Of Double)
@@ -157,32 +163,46 @@ Public Class CalculoTests
     End Sub
 
     ' Several inflow points: the table lists the HEC-RAS flow boundaries and offers the HEC-HMS
-    ' elements; each boundary then reads its element's flow.
+    ' elements; saved and opened again, each boundary then reads its element's flow.
     <Fact>
     Public Sub InflowTableLinksBoundariesToHmsElements()
         Dim Ventana As Form1 = AbreVentana()
         Dim Proyecto As String = PreparaHms(Ventana)
         Dim Flujo As New List(Of String)(File.ReadAllLines(Path.ChangeExtension(Proyecto, ".u01")))
-        Flujo.InsertRange(Flujo.FindLastIndex(Function(l) l.StartsWith("Boundary Location=")),
-                          {"Boundary Location=Rio Ejemplo     ,Tramo 1         ,200     ,        ,                ,                ,                ",
-                           "Interval=1HOUR", "Lateral Inflow Hydrograph= 3 ", "       5       5       5", "DSS Path=", "Use DSS=False", "Use Fixed Start Time=False",
-                           "Fixed Start Date/Time=,", "Is Critical Boundary=False", "Critical Boundary Flow="})
+        For Each Estacion As String In {"200", "300"}
+            Flujo.InsertRange(Flujo.FindLastIndex(Function(l) l.StartsWith("Boundary Location=")),
+                              {"Boundary Location=Rio Ejemplo     ,Tramo 1         ," & Estacion & "     ,        ,                ,                ,                ",
+                               "Interval=1HOUR", "Lateral Inflow Hydrograph= 3 ", "       5       5       5", "DSS Path=", "Use DSS=False", "Use Fixed Start Time=False",
+                               "Fixed Start Date/Time=,", "Is Critical Boundary=False", "Critical Boundary Flow="})
+        Next
         File.WriteAllLines(Path.ChangeExtension(Proyecto, ".u01"), Flujo)
 
         Ventana.Pto2HMS_btn.Checked = True
         Dim Tabla As DataGridView = Ventana.DataGridView2oMasPtos
-        Assert.True(Ventana.PtosEntradaQ_gbx.Enabled)
-        Assert.Equal(2, Tabla.Rows.Count)
+        Assert.Equal(3, Tabla.Rows.Count)
         Assert.Equal({"Rio Ejemplo", "Tramo 1", "200"}, {CStr(Tabla.Rows(1).Cells(0).Value), CStr(Tabla.Rows(1).Cells(1).Value), Trim(CStr(Tabla.Rows(1).Cells(2).Value))})
         Assert.Equal({"W100", "J1"}, Ventana.DataGridViewComboBoxSubbasin.Items.Cast(Of String)())
-        Tabla.Rows(0).Cells(3).Value = "W100"
-        Tabla.Rows(1).Cells(3).Value = "J1"
+        For Each Fila As DataGridViewRow In Tabla.Rows
+            Fila.Cells(3).Value = If(Fila.Index = 0, "W100", "J1")
+        Next
+        Dim Guardado As String = Temporal(".dat")
+        Responde(EligeArchivo(Guardado))
+        Ventana.SalvarProyectoToolStripMenuItem.PerformClick()
+        Libera(Ventana)
+
+        Ventana = AbreVentana()
+        Tabla = Ventana.DataGridView2oMasPtos
+        Responde(EligeArchivo(Guardado))
+        Ventana.AbrirToolStripButton.PerformClick()
+        Assert.True(Ventana.PtosEntradaQ_gbx.Enabled)
+        Assert.Equal({"400", "200", "300"}, Tabla.Rows.Cast(Of DataGridViewRow)().Select(Function(f) CStr(f.Cells(2).Value)))
 
         Responde(Acepta)
         Assert.Throws(Of FileNotFoundException)(Sub() Ventana.btnCalcularDet.PerformClick())
         Dim Reescrito() As String = File.ReadAllLines(Path.ChangeExtension(Proyecto, ".u01"))
-        Assert.Equal({"DSS Path=//W100/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/", "DSS Path=//J1/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/"}, Reescrito.Where(Function(l) l.StartsWith("DSS Path=")))
+        Assert.Equal({"DSS Path=//W100/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/", "DSS Path=//J1/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/", "DSS Path=//J1/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/"}, Reescrito.Where(Function(l) l.StartsWith("DSS Path=")))
         Libera(Ventana)
+        File.Delete(Guardado)
     End Sub
 
     ' A rain file of flows (hazard Caudal) sets the range of scenarios to run.
@@ -277,7 +297,9 @@ Public Class CalculoTests
         Libera(Ventana)
     End Sub
 
-    ' Cancel asks first; a yes stops the run with an exception out of the button's handler.
+    ' Cancel asks first, and No lets the run go on. Yes, clicked with the pointer while the
+    ' rational run reads its rain scenarios, ends the run with no result and tells the user; the
+    ' window can then calculate again.
     <Fact>
     Public Sub CancelAsksThenStopsTheRun()
         Dim Ventana As Form1 = AbreVentana()
@@ -285,9 +307,29 @@ Public Class CalculoTests
         Responde(Lee(New List(Of String), DialogResult.No))
         Ventana.btnCancelarDet.PerformClick()
         Assert.True(Ventana.btnCancelarDet.Enabled)
-        Responde(Lee(New List(Of String), DialogResult.Yes))
-        Assert.Equal("Run cancelled by user", Assert.Throws(Of Exception)(Sub() Ventana.btnCancelarDet.PerformClick()).Message)
-        Assert.False(Ventana.btnCancelarDet.Enabled)
+
+        PreparaRacional(Ventana, Enumerable.Repeat(100.0, 20).ToArray())
+        Dim Hidrograma As Action(Of Form) = Sub(Forma) CType(Forma, HidrogramaUnitario_Form).AceptarHidro_btn.PerformClick()
+        Dim Textos As New List(Of String)
+        Responde(Acepta, Acepta, Lee(New List(Of String)), Hidrograma, Lee(New List(Of String), DialogResult.Yes), Lee(Textos))
+        Dim Reloj As New Timer With {.Interval = 1}
+        AddHandler Reloj.Tick, Sub()
+                                   If Not Ventana.lblAvances.Text.StartsWith(WindowsApplication1.My.Resources.scenario) Then Exit Sub
+                                   Reloj.Stop()
+                                   Dim Centro As Drawing.Point = Ventana.btnCancelarDet.PointToScreen(New Drawing.Point(Ventana.btnCancelarDet.Width \ 2, Ventana.btnCancelarDet.Height \ 2))
+                                   Process.Start("xdotool", "mousemove --sync " & Centro.X & " " & Centro.Y & " click 1").WaitForExit(10000)
+                               End Sub
+        Reloj.Start()
+        Ventana.btnCalcularDet.PerformClick()
+        Reloj.Dispose()
+        Assert.Contains(WindowsApplication1.My.Resources.processCanceled, Textos)
+        Assert.False(File.Exists(Ventana.txtAMEResDet.Text))
+        Assert.True(Ventana.btnCalcularDet.Enabled)
+
+        Responde(Acepta, Acepta, Lee(New List(Of String)), Hidrograma, Lee(Textos))
+        Ventana.btnCalcularDet.PerformClick()
+        Assert.Contains(WindowsApplication1.My.Resources.processOK, Textos)
+        Assert.True(File.Exists(Ventana.txtAMEResDet.Text))
         Libera(Ventana)
     End Sub
 

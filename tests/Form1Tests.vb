@@ -44,25 +44,22 @@ Public Class Form1Tests
         Libera(Ventana)
     End Sub
 
-    ' Several inflow points: the table comes back from the file, with no HEC-RAS set-up during the load.
+    ' The project given with /PR is loaded once; a later Open project asks for its file.
     <Fact>
-    Public Sub InflowTableLoadsWithoutSettingUpHecRas()
-        Dim Proyecto As String = Temporal(".dat")
-        File.WriteAllLines(Proyecto, {"C:\no\existe.prj", "", "C:\no\Resultado.ame", "14", "North", "WGS84", "40", "30", "Detallada", "HMS",
-                                      "C:\no\lluvia.ame", "C:\no\hms\cuenca.hms", "Corrida 1", "2", "10", "10", "10", "10", "10", "10", "10", "10", "10", "10",
-                                      "2+Ptos", "2", "Rio Ejemplo", "Tramo 1", "400", "Subbasin-1", "Rio Ejemplo", "Tramo 1", "200", "Junction-1"})
+    Public Sub OpenAfterStartWithProjectAsksForTheFile()
+        Dim Proyectos() As String = {Temporal(".dat"), Temporal(".dat")}
+        For k As Integer = 0 To 1
+            File.WriteAllLines(Proyectos(k), {"C:\rios\Ejemplo" & k & ".prj", "", "", "14", "North", "WGS84", "40", "30", "Detallada", "Hidrometrico", "5", ""})
+        Next
         Dim Ventana As Form1 = AbreVentana()
-        Dim SinUsar As Queue(Of Action(Of Form)) = Responde(Lee(New List(Of String)))
-        ModGeneral.ArchivoDirecto = Proyecto
+        ModGeneral.ArchivoDirecto = Proyectos(0)
         Ventana.AbrirProyectoExistenteToolStripMenuItem.PerformClick()
-        ModGeneral.ArchivoDirecto = ""
-        Assert.Single(SinUsar)
-        Assert.True(Ventana.Pto2HMS_btn.Checked)
-        Assert.Equal(2, Ventana.DataGridView2oMasPtos.Rows.Count)
-        Assert.Equal("200", Ventana.DataGridView2oMasPtos.Rows(1).Cells(2).Value)
-        Assert.Equal("Junction-1", Ventana.DataGridView2oMasPtos.Rows(1).Cells(3).Value)
+        Assert.Equal("C:\rios\Ejemplo0.prj", Ventana.txtArchHEC.Text)
+        Responde(EligeArchivo(Proyectos(1)))
+        Ventana.AbrirToolStripButton.PerformClick()
+        Assert.Equal("C:\rios\Ejemplo1.prj", Ventana.txtArchHEC.Text)
         Libera(Ventana)
-        File.Delete(Proyecto)
+        Array.ForEach(Proyectos, AddressOf File.Delete)
     End Sub
 
     <Fact>

@@ -70,6 +70,7 @@ Partial Public Class Form1
             btnCancelarDet.Enabled = True
             cmdDibujarPend.Enabled = False
 
+            Try
             TXTError.Clear()
 
             ' The old result is deleted so the existence check after the run reflects only this
@@ -864,6 +865,21 @@ Partial Public Class Form1
                 PescaEventoHec(100, "ERROR ARCHIVO DE SALIDA NO FUE GENERADO")
             End If
 
+            Catch ex As Exception When Not btnCancelarDet.Enabled
+                ' CancelarDetallada disables Cancel and throws; the run ends here.
+                If RunCom Then
+                    PescaEventoHec(0, My.Resources.processCanceled)
+                Else
+                    MsgBox(My.Resources.processCanceled, MsgBoxStyle.Critical, "")
+                End If
+                ToolStrip1.Enabled = True
+                MenuStrip1.Enabled = True
+                btnCalcularDet.Enabled = True
+                cmdDibujarPend.Enabled = True
+                ProgressBar1.Visible = False
+                ProgressBar2.Visible = False
+                Hec.CerrarHECRAS()
+            End Try
         End If
 
 

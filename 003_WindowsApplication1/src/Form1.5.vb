@@ -566,7 +566,8 @@ Partial Public Class Form1
     End Function
     ''' <summary>
     ''' The calculation runs on the UI thread and yields through Application.DoEvents, so this
-    ''' handler runs inside that call. The exception propagates out of DoEvents and ends the run.
+    ''' handler runs inside that call. The exception propagates out of DoEvents (Form1's
+    ''' ThreadException handler throws it again) and CalcularDetallada ends the run.
     ''' Answering No lets the run continue.
     ''' </summary>
     Private Sub CancelarDetallada(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancelarDet.Click

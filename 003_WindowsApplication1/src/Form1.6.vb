@@ -35,6 +35,9 @@ Partial Public Class Form1
         ' Llamada necesaria para el Diseñador.
         InitializeComponent()
         CheckForIllegalCrossThreadCalls = False
+        ' Mono hands an exception from an event handled inside Application.DoEvents to
+        ' Application.ThreadException and goes on; thrown again here, it leaves DoEvents.
+        AddHandler Application.ThreadException, Sub(origen, evento) Throw evento.Exception
         ArchivoDirecto = ""
         Dim QueHay() As String = Environment.GetCommandLineArgs
         Dim i As Integer, cmdl As String

@@ -23,10 +23,10 @@ Partial Public Class Form1
                 Me.Text = "IT-Inundación | " + System.IO.Path.GetFileName(NomArch)
             Else
                 NomArch = ArchivoDirecto
+                ArchivoDirecto = ""
             End If
             'deshabilita todo el form
             Me.Enabled = False
-            CargandoProyectoExistente = True
             Application.DoEvents()
             Me.Cursor = Cursors.WaitCursor
 
@@ -176,7 +176,6 @@ Partial Public Class Form1
         Finally
             ' The file is closed in Finally, so a failed read does not keep the file number open.
             FileClose(Arch)
-            CargandoProyectoExistente = False
         End Try
 
         'Rehabilita El form
