@@ -52,4 +52,25 @@ Public Class ProgramaTests
         Ame.Close()
     End Sub
 
+    ' Help > Help contents hands the viewer named in MONO_HELP_VIEWER the help file shipped in Ayuda beside the program.
+    <Fact>
+    Public Sub HelpOpensTheShippedHelpFile()
+        Dim Registro As String = Temporal(".txt")
+        Dim Visor As String = Temporal(".sh")
+        File.WriteAllText(Visor, "#!/bin/sh" & vbLf & "echo ""$1"" > " & Registro & vbLf)
+        Process.Start("chmod", "+x " & Visor).WaitForExit()
+        Dim Inicio As New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WindowsApplication1.exe")) With {.UseShellExecute = False}
+        Inicio.EnvironmentVariables("MONO_HELP_VIEWER") = Visor
+        Dim Programa As Process = Process.Start(Inicio)
+        Process.Start("xdotool", "search --sync --name ""IT-Inund.*[|]"" windowfocus --sync sleep 1 key alt+h sleep 1 key h").WaitForExit(30000)
+        Dim Limite As DateTime = Now.AddSeconds(30)
+        While Not File.Exists(Registro) AndAlso Now < Limite
+            Threading.Thread.Sleep(200)
+        End While
+        Programa.Kill()
+        Dim Ayuda As String = File.ReadAllText(Registro).Trim()
+        Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Ayuda", "Ayuda_IT-Inundacion.chm"), Ayuda)
+        Assert.True(File.Exists(Ayuda))
+    End Sub
+
 End Class
