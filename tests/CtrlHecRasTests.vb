@@ -123,8 +123,8 @@ Public Class CtrlHecRasTests
         Assert.Equal("Tormenta 1", Ame.ScenarioName(1))
         Dim Cauce As PointType = Geo(Hec, 500150, 2000100)
         Assert.InRange(Ame.GetIntensidad(1, 1, 1, Cauce, TipoInterpolacion.porCelda), 3.0, 4.5)
-        ' The channel is wet at all 25 hourly output times of the 24-hour run, which is its residence time.
-        Assert.Equal(24.0, Ame.GetIntensidad(1, 2, 1, Cauce, TipoInterpolacion.porCelda))
+        ' The channel is wet at all 25 hourly output times of the 25-hour hydrograph: 25 h of residence.
+        Assert.Equal(25.0, Ame.GetIntensidad(1, 2, 1, Cauce, TipoInterpolacion.porCelda))
         Ame.Close()
     End Sub
 

@@ -2569,12 +2569,11 @@ Public Class CtrlHecRas
                                         VecTiempos = 0
                                         cont_t = 0
 
-                                        ' Residence time is the span of the longest run of
-                                        ' consecutive output times with positive interpolated
-                                        ' depth: its length less one, multiplied by the step.
-                                        ' Profile 1 is the maximum, so the output times start at
-                                        ' profile 2. Depths 0, 0.2, 0.4, 0.5, 0, 0.1 with Paso 0.25
-                                        ' give a run of 3, which is 0.5 hours.
+                                        ' Residence time is the longest run of consecutive output
+                                        ' times with positive interpolated depth, multiplied by
+                                        ' the step. Depths 0, 0.2, 0.4, 0.5, 0, 0.1 with Paso 0.25
+                                        ' give a run of 3, which is 0.75 hours.
+                                        ' Profile 1 is the maximum, so the output times start at profile 2.
                                         For cont_times = 2 To nTiempos
 
                                             If InterpolaSecciones(Ptest, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc).EscenarioUnsteady(Escenario).TiempoUnsteady(cont_times).Tirante_PointType, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).EscenarioUnsteady(Escenario).TiempoUnsteady(cont_times).Tirante_PointType) > 0 Then
@@ -2586,7 +2585,7 @@ Public Class CtrlHecRas
 
                                         Next
 
-                                        GridTiempoResid.SetZValue(tx, ty, Math.Max(cont_t - 1, 0) * Paso)
+                                        GridTiempoResid.SetZValue(tx, ty, cont_t * Paso)
                                     End If
 
                                 Next
