@@ -100,6 +100,48 @@ Public Class CtrlHecRasTests
         Ame.Close()
     End Sub
 
+    ' With the bridge as the second-to-last node, the section before it is paired with the last one.
+    <Fact>
+    Public Sub SteadyRunWithTheBridgeBeforeTheLastSection()
+        Dim Proyecto As String = CopiaProyecto("Permanente")
+        Dim Geometria As String = Path.ChangeExtension(Proyecto, ".g01")
+        Dim Texto As String = File.ReadAllText(Geometria)
+        Dim Inicio As Integer = Texto.IndexOf("Type RM Length L Ch R = 3 ,250")
+        Dim Puente As String = Texto.Substring(Inicio, Texto.IndexOf("Type RM Length L Ch R = 1 ,200") - Inicio)
+        Texto = Texto.Remove(Inicio, Puente.Length)
+        File.WriteAllText(Geometria, Texto.Insert(Texto.IndexOf("Type RM Length L Ch R = 1 ,100"), Puente.Replace(",250", ",150")))
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "Hidrometrico")
+        Dim Escenarios(1) As DatosEscenario
+        Escenarios(1) = New DatosEscenario With {.Nombre = "Escenario 1", .Frec = 0.01, .Gasto = 250}
+        Hec.ArmaArchivoPerfiles(Escenarios)
+        Dim Resultado As String = Path.ChangeExtension(Proyecto, ".ame")
+        Assert.Empty(Hec.EjecutarSteadyFlow(Metadatos("Flood depth"), Resultado, Path.ChangeExtension(Proyecto, ".log")))
+        Dim Ame As New AMENormal
+        Assert.True(Ame.OpenRead(Resultado))
+        Assert.True(Ame.GetIntensidad(1, 1, 1, Geo(Hec, 500250, 2000100), TipoInterpolacion.porCelda) > 1)
+        Ame.Close()
+    End Sub
+
+    ' Under a culture with a decimal comma, the geometry's coordinates and the flows written for
+    ' HEC-RAS keep the dot.
+    <Fact>
+    Public Sub DecimalCommaCultureReadsAndWritesDots()
+        Dim Cultura As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+        Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("es-ES")
+        Try
+            Dim Proyecto As String = CopiaProyecto("Permanente")
+            Dim Hec As CtrlHecRas = Inicializado(Proyecto, "Hidrometrico")
+            Dim Utm As BoundingBox = Hec.Limites(False)
+            Assert.Equal({500000.0, 500328.0, 2000000.0, 2000200.0}, {Utm.Xmin, Utm.Xmax, Utm.Ymin, Utm.Ymax})
+            Dim Escenarios(1) As DatosEscenario
+            Escenarios(1) = New DatosEscenario With {.Nombre = "Escenario 1", .Frec = 0.1, .Gasto = 50.5}
+            Hec.ArmaArchivoPerfiles(Escenarios)
+            Assert.Contains("    50.5", File.ReadAllLines(Path.ChangeExtension(Proyecto, ".f01")))
+        Finally
+            Threading.Thread.CurrentThread.CurrentCulture = Cultura
+        End Try
+    End Sub
+
     <Fact>
     Public Sub RunWithoutInicializaIsRefused()
         Assert.Equal({New RecursosIdiomas().ProjectNotInitiated}, New CtrlHecRas().EjecutarSteadyFlow(Metadatos("Flood depth")).ToArray())
@@ -128,6 +170,27 @@ Public Class CtrlHecRasTests
         Ame.Close()
     End Sub
 
+    ' Output times every 30 seconds: the residence time counts them in hours.
+    <Fact>
+    Public Sub UnsteadyRunWithOutputInSeconds()
+        Dim Proyecto As String = CopiaProyecto("NoPermanente")
+        Dim Plan As String = Path.ChangeExtension(Proyecto, ".p01")
+        File.WriteAllText(Plan, File.ReadAllText(Plan).Replace("02FEB2014,0100", "01FEB2014,0200").Replace("Instantaneous Interval=1HOUR", "Instantaneous Interval=30SEC"))
+        Dim Hec As CtrlHecRas = Inicializado(Proyecto, "HMS", 1)
+        Dim Md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA = Metadatos("Flood depth", "Residence time of the flood")
+        Dim Resultado As String = Path.ChangeExtension(Proyecto, ".ame")
+        Dim Ame As New AMENormal(TipoAmenaza.AMEG_NIVEL_INUNDACION_DETALLADO, 2, 2, TipoDistribucion.D_No_Varia, TipoVariable.VAR_RANDPER_ESC_NIVEL_INUND, Md)
+        Ame.OpenWrite(Resultado)
+        Dim Corrida As Threading.Tasks.Task(Of ArrayList) = Threading.Tasks.Task.Run(Function() Hec.EjecutarUnsteadyFlow(1, 1, Ame, New DatosEscenario With {.Nombre = "Tormenta 1", .Frec = 0.02}, Md, Resultado, Path.ChangeExtension(Proyecto, ".log")))
+        Assert.True(Corrida.Wait(120000))
+        Assert.Empty(Corrida.Result)
+        Ame.Close()
+        Assert.True(Ame.OpenRead(Resultado))
+        ' 121 output times from 01:00 to 02:00, all wet in the channel.
+        Assert.Equal(121 * 30 / 3600, Ame.GetIntensidad(1, 2, 1, Geo(Hec, 500150, 2000100), TipoInterpolacion.porCelda), 4)
+        Ame.Close()
+    End Sub
+
     ' The HEC-HMS job's rewriting of the HEC-RAS plan and unsteady flow files.
     <Fact>
     Public Sub UnsteadyFilesAreRewrittenToReadHmsResults()
@@ -146,6 +209,13 @@ Public Class CtrlHecRasTests
         Assert.Contains("DSS File=C:\hms\res.dss", Flujo)
         Assert.Contains("DSS Path=//B1/FLOW//1HOUR/RUN:R1/", Flujo)
         Assert.Single(Flujo, "Use DSS=True")
+
+        ' A flow file whose boundary is not at the reach's first station is left as it was.
+        Dim Otro As String = File.ReadAllText(Path.ChangeExtension(Proyecto, ".u01")).Replace(",400     ,", ",401     ,")
+        File.WriteAllText(Path.ChangeExtension(Proyecto, ".u01"), Otro)
+        Assert.Throws(Of InvalidDataException)(Sub() Hec.ArmaArchivosUnsteady("C:\hms\res.dss", "//B1/FLOW//1HOUR/RUN:R1/", 3, "February", "13:00"))
+        Assert.Equal(Otro, File.ReadAllText(Path.ChangeExtension(Proyecto, ".u01")))
+        File.WriteAllLines(Path.ChangeExtension(Proyecto, ".u01"), Flujo)
 
         Dim Matriz(1, 0) As String
         Matriz(0, 0) = CStr(Puntos(0))

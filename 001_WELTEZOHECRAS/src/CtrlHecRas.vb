@@ -489,18 +489,20 @@ Public Class CtrlHecRas
         End Try
 
         ' The monitor runs at below-normal priority only while Compute_CurrentPlan blocks, and is
-        ' killed as soon as the call returns.
+        ' killed as soon as the call returns or throws.
         Dim ModuloMonitoreo As Process = Process.Start(AppDomain.CurrentDomain.BaseDirectory & "MonitorSOLRIDOR.exe", "/TMR 30 /LOG " & Chr(34) & NomFileLog & Chr(34))
         ModuloMonitoreo.PriorityClass = ProcessPriorityClass.BelowNormal
 
-        releaseObject(hecras)
-        hecras.ShowRas()
-        ' Reopening picks up plan and flow files rewritten since the last open.
-        hecras.Project_Open(ProjectFile)
+        Try
+            releaseObject(hecras)
+            hecras.ShowRas()
+            ' Reopening picks up plan and flow files rewritten since the last open.
+            hecras.Project_Open(ProjectFile)
 
-        Result = hecras.Compute_CurrentPlan(1, mcomp)
-
-        ModuloMonitoreo.Kill()
+            Result = hecras.Compute_CurrentPlan(1, mcomp)
+        Finally
+            ModuloMonitoreo.Kill()
+        End Try
 
         ' On failure the controller's messages in mcomp follow the generic error, and the wrapper
         ' is released. The probe at the start of the next Ejecutar then builds a new controller.
@@ -1000,6 +1002,8 @@ Public Class CtrlHecRas
             i += 1
         Loop
 
+        ' Without the station's boundary there is nothing to rewrite, and the file stays as it is.
+        If nd = 0 Then Throw New InvalidDataException(mvarUnsteadyFlow & ": no boundary at river station " & nombredatum)
 
         Dim fich2 As New StreamWriter(mvarUnsteadyFlow)
 
@@ -1439,8 +1443,8 @@ Public Class CtrlHecRas
                     If (Now.ToOADate - t1.ToOADate) * 24 * 60 * 60 >= 10 Then
                         ' Progress is reported at most every 10 seconds. t1 starts at the default
                         ' Date, so the first node always reports. Example: with 2 rivers, river 2,
-                        ' reach 1 of 1 and node 5 of 10 give 50 + 50 × 5 × 1 / 10 = 75 percent.
-                        porcntj = (contRio - 1) * 100 / hecras.Geometry.nRiver + (100 / hecras.Geometry.nRiver) * contNodo * contReach / (hecras.Geometry.nNode(contRio, contReach) * hecras.Geometry.nReach(contRio))
+                        ' reach 1 of 1 and node 5 of 10 give 50 + 50 × (0 + 5 / 10) / 1 = 75 percent.
+                        porcntj = (contRio - 1) * 100 / hecras.Geometry.nRiver + (100 / hecras.Geometry.nRiver) * (contReach - 1 + contNodo / hecras.Geometry.nNode(contRio, contReach)) / hecras.Geometry.nReach(contRio)
                         '---> Control de Valores Erróneos
                         If porcntj < 0 Then porcntj = 0
                         ' Values above 100 are reset to 0 rather than clamped.
@@ -1771,13 +1775,13 @@ Public Class CtrlHecRas
                     P3 = Mid(nlineas, 33, 16)
                     P4 = Mid(nlineas, 49, 16)
 
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = P1
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = P2
+                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = Val(P1)
+                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = Val(P2)
                     cont += 1
 
                     If Trim(P3) <> "" And Trim(P4) <> "" Then
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = P3
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = P4
+                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = Val(P3)
+                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = Val(P4)
                         cont += 1
                     End If
 
@@ -1808,30 +1812,30 @@ Public Class CtrlHecRas
                     PA9 = Mid(nlineas, 65, 8)
                     PA10 = Mid(nlineas, 73, 8)
 
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = PA1
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = PA2
+                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA1)
+                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA2)
                     cont += 1
 
                     If Trim(PA3) <> "" And Trim(PA4) <> "" Then
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = PA3
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = PA4
+                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA3)
+                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA4)
                         cont += 1
 
                         If Trim(PA5) <> "" And Trim(PA6) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = PA5
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = PA6
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA5)
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA6)
                             cont += 1
                         End If
 
                         If Trim(PA7) <> "" And Trim(PA8) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = PA7
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = PA8
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA7)
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA8)
                             cont += 1
                         End If
 
                         If Trim(PA9) <> "" And Trim(PA10) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = PA9
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = PA10
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA9)
+                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA10)
                             cont += 1
                         End If
 
@@ -1943,15 +1947,15 @@ Public Class CtrlHecRas
     End Function
 
     ''' <summary>
-    ''' Copies the discharges of M(1..n) into a 0-based array of n strings, formatted with the
-    ''' current culture.
+    ''' Copies the discharges of M(1..n) into a 0-based array of n strings, with a dot for decimals
+    ''' whatever the current culture.
     ''' </summary>
     Private Function GetVector(ByVal M() As DatosEscenario) As String()
         Dim VectorSalida(UBound(M) - 1) As String
 
         For i As Integer = 1 To UBound(M)
 
-            VectorSalida(i - 1) = M(i).Gasto.ToString
+            VectorSalida(i - 1) = M(i).Gasto.ToString(Globalization.CultureInfo.InvariantCulture)
 
         Next
 
@@ -2351,7 +2355,7 @@ Public Class CtrlHecRas
                                 ' indmas1 skips following nodes that have no polygon, so
                                 ' interpolation pairs this section with the one that closes its
                                 ' polygon.
-                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc < nsecc - 1 Then
+                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc + 1 + indmas1 < nsecc Then
                                     indmas1 += 1
                                 Else
                                     ssimple = False
@@ -2427,7 +2431,7 @@ Public Class CtrlHecRas
                             indmas1 = 0
 
                             Do While ssimple
-                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc < nsecc - 1 Then
+                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc + 1 + indmas1 < nsecc Then
                                     indmas1 += 1
                                 Else
                                     ssimple = False
@@ -2491,9 +2495,9 @@ Public Class CtrlHecRas
             linea = fichplan.ReadLine
             If Mid(linea, 1, 22) = "Instantaneous Interval" Then
                 Do While cont = False
-                    ' The number must be followed by one of M, H, D, W or Y. ind starts at 25, so
+                    ' The number must be followed by one of S, M, H, D, W or Y. ind starts at 25, so
                     ' at least one digit is assumed.
-                    If Mid(linea, ind, 1) = "M" Or Mid(linea, ind, 1) = "H" Or Mid(linea, ind, 1) = "D" Or Mid(linea, ind, 1) = "W" Or Mid(linea, ind, 1) = "Y" Then
+                    If Mid(linea, ind, 1) = "S" Or Mid(linea, ind, 1) = "M" Or Mid(linea, ind, 1) = "H" Or Mid(linea, ind, 1) = "D" Or Mid(linea, ind, 1) = "W" Or Mid(linea, ind, 1) = "Y" Then
                         cont = True
                     Else
                         ind += 1
@@ -2510,9 +2514,11 @@ Public Class CtrlHecRas
         Dim Paso As Double = CInt(Mid(linea, 24, ind - 24))
         Dim Unidades As String = Trim(Mid(linea, ind, 8))
 
-        ' Paso ends up in hours. MIN divides by 60, DAY multiplies by 24 and WEEK by 168. Any
-        ' other unit text, HOUR included, keeps the number as it is.
-        If Unidades = "MIN" Then
+        ' Paso ends up in hours. SEC divides by 3600, MIN by 60, DAY multiplies by 24 and WEEK
+        ' by 168. Any other unit text, HOUR included, keeps the number as it is.
+        If Unidades = "SEC" Then
+            Paso = Paso / 3600
+        ElseIf Unidades = "MIN" Then
             Paso = Paso / 60
         ElseIf Unidades = "DAY" Then
             Paso = Paso * 24
@@ -2547,7 +2553,7 @@ Public Class CtrlHecRas
                             indmas1 = 0
 
                             Do While ssimple
-                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc < nsecc - 1 Then
+                                If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).RS_Polygono Is Nothing And cont_secc + 1 + indmas1 < nsecc Then
                                     indmas1 += 1
                                 Else
                                     ssimple = False
