@@ -140,6 +140,14 @@ Public Class CalculoTests
         Dim Ventana As Form1 = AbreVentana()
         Dim Proyecto As String = PreparaHms(Ventana)
         Dim Hms As String = Path.GetDirectoryName(Proyecto)
+        ' A run that the run file does not hold ends the calculation with its message.
+        Ventana.txtCorridaHMSDet.Text = "Corrida 9"
+        Dim Textos As New List(Of String)
+        Responde(Acepta, Lee(Textos))
+        Ventana.btnCalcularDet.PerformClick()
+        Assert.Contains(WindowsApplication1.My.Resources.noRunFile, Textos)
+        Assert.True(Ventana.btnCalcularDet.Enabled)
+        Ventana.txtCorridaHMSDet.Text = "Corrida 1"
         Responde(Acepta)
         Assert.Throws(Of FileNotFoundException)(Sub() Ventana.btnCalcularDet.PerformClick())
 
@@ -159,6 +167,15 @@ Public Class CalculoTests
         Dim Flujo() As String = File.ReadAllLines(Path.ChangeExtension(Proyecto, ".u01"))
         Assert.Contains("DSS File=" & Hms & "\Cuenca.dss", Flujo)
         Assert.Contains("DSS Path=//Salida/FLOW/01FEB2014/1HOUR/RUN:Corrida 1/", Flujo)
+        Libera(Ventana)
+
+        ' A 270-day storm: the first tenth ends on day 28 of the run, 28 February.
+        Ventana = AbreVentana()
+        Hms = Path.GetDirectoryName(PreparaHms(Ventana))
+        Ventana.txtDuracionHMSDet.Text = "270"
+        Responde(Acepta)
+        Assert.Throws(Of FileNotFoundException)(Sub() Ventana.btnCalcularDet.PerformClick())
+        Assert.Equal("     Pathname: /SHG//PRECIP/01FEB2014:0100/28FEB2014:0100//", File.ReadAllLines(Path.Combine(Hms, "Cuenca.grid"))(10))
         Libera(Ventana)
     End Sub
 
@@ -223,10 +240,11 @@ Public Class CalculoTests
         Dim Curva As String = Path.ChangeExtension(Proyecto, ".qtr")
         File.WriteAllText(Curva, "tres" & vbCrLf)
         Ventana.txtCurvaGasto.Text = Curva
+        Ventana.txtDuracionHMSDet.Text = "dos"
         Dim Casos As New Dictionary(Of RadioButton, String()) From {
             {Ventana.MetHidrometrico_btn, {WindowsApplication1.My.Resources.noDeterminedNumberScenarios, WindowsApplication1.My.Resources.errorsReadingQTR}},
             {Ventana.MetRacional_btn, {WindowsApplication1.My.Resources.noCauceSelected}},
-            {Ventana.MetHMS_btn, {WindowsApplication1.My.Resources.noRunSpecified}}}
+            {Ventana.MetHMS_btn, {WindowsApplication1.My.Resources.noRunSpecified, WindowsApplication1.My.Resources.durationNotInteger}}}
         For Each Caso In Casos
             Caso.Key.Checked = True
             Dim Textos As New List(Of String)
@@ -350,6 +368,20 @@ Public Class CalculoTests
         Dim Maximos As New ModGRN
         Assert.Equal("", Maximos.ReadGRNFromFile(Path.Combine(Path.GetDirectoryName(GetType(Flood2D).Assembly.Location), "Zona de estudio Maximos.grd")))
         Assert.Equal(Solver.MaxH.GetZ(2, 5), Maximos.GetZ(2, 5))
+
+        ' The same solver again, on a 4 × 4 grid: the wet cells of the first run are gone.
+        Dim Chica As New GridHeader(4, 4, -99.0, -98.9997, 18.0, 18.0003, 0, 0)
+        Solver.Z = Solver.GeneraTopoLinealX(Chica, 100, 100)
+        ReDim Solver.q(4, 4)
+        Solver.q(2, 2) = 0.01
+        Assert.Empty(Solver.ComputeFlood(Chica, 0, 60, 40, 0.03, 100, 80))
+        Assert.True(Solver.MaxH.GetZ(2, 2) > 0)
+
+        ' The parabola's ends stand at Zini and its vertex in the middle of the x range.
+        Dim Parabola As ModGRN = Solver.GeneraTopoParabolaX(Malla, 100, 1000)
+        Assert.Equal(100.0, Parabola.GetZ(1, 1), 3)
+        Assert.Equal(100.0, Parabola.GetZ(12, 1), 3)
+        Assert.InRange(Parabola.GetZ(6, 1), 99.7, 99.8)
     End Sub
 
 End Class

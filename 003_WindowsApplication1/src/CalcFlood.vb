@@ -52,6 +52,7 @@ Public Class Flood2D
         Dim eA As Double = Dt / 2 / DxEnMetros
         Dim eB As Double = Dt / 2 / DyEnMetros
         ReDim Mojados(Nx, Ny)
+        VecMojados = New ArrayList
         ' Extremes start inverted so the first stored value sets both.
         MaxH = New ModGRN(TipoVariable.double, MallaCalculo) : MaxH.SetZlo(1.0E+20) : MaxH.SetZhi(-1.0E+20)
         ReDim U0(Nx, Ny)
@@ -344,9 +345,9 @@ Public Class Flood2D
         Dim sA As Double = s * Topo.Ancho
         For i = 1 To Topo.Nx
             Dim Pt As PointType = Topo.GetCoordinates(i, 1)
-            ' Z = Zini - s*x*(1 - x/Ancho), using the absolute x coordinate. With Ancho=100,
-            ' s=0.01 and x=50, Z = Zini - 0.25.
-            Dim Z As Double = Zini - s * Topo.Ancho * Pt.x / Topo.Ancho * (1 - Pt.x / Topo.Ancho)
+            ' Z = Zini - s*x*(1 - x/Ancho), with x measured from the grid's lower x bound. With
+            ' Ancho=100, s=0.01 and x=50, Z = Zini - 0.25.
+            Dim Z As Double = Zini - s * Topo.Ancho * (Pt.x - Topo.Xlo) / Topo.Ancho * (1 - (Pt.x - Topo.Xlo) / Topo.Ancho)
             For j = 1 To Topo.Ny
                 Topo.SetZValue(i, j, Z)
             Next

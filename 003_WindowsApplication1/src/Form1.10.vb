@@ -78,6 +78,7 @@ Public Class InputClass
         ' The text is copied back even when the user cancels, so callers must check the returned
         ' result before using value.
         value = inputTextBox.Text
+        inputForm.Dispose()
         Return result
     End Function
 

@@ -289,15 +289,15 @@ Partial Public Class Form1
                                     End If
 
                                     'Calcular con la uniforme
-                                    A = CSng(((A - (508 / F) + (5.08)) ^ 2) / (A + (2032 / F) - 20.32))
+                                    If A - (508 / F) + (5.08) > 0 Then A = CSng(((A - (508 / F) + (5.08)) ^ 2) / (A + (2032 / F) - 20.32)) Else A = 0
                                     ' Both lines apply the SCS curve-number runoff formula, with F
                                     ' as the curve number. The potential retention is S = 2540/F -
                                     ' 25.4 in centimetres, so 508/F - 5.08 is 0.2S and 2032/F -
                                     ' 20.32 is 0.8S. For example, with F = 80 and A = 10: S =
                                     ' 6.35, and (10 - 1.27)^2 / (10 + 5.08) ≈ 5.05 cm, which
                                     ' becomes 0.0505 m after the division by 100. CSng rounds the
-                                    ' result to single precision.
-                                    B = CSng(((B - (508 / F) + (5.08)) ^ 2) / (B + (2032 / F) - 20.32))
+                                    ' result to single precision. Rain up to 0.2S gives no runoff.
+                                    If B - (508 / F) + (5.08) > 0 Then B = CSng(((B - (508 / F) + (5.08)) ^ 2) / (B + (2032 / F) - 20.32)) Else B = 0
 
                                     'Pasar de cm a m
                                     A = A / 100
@@ -314,15 +314,14 @@ Partial Public Class Form1
                                             Hs = 1
                                         Case 12
                                             Hs = 0
+                                        Case Else
+                                            Hs = 0
                                     End Select
 
 
                                     'Calcular A y B a partir de la profundidad
                                     A = A * Hs
-                                    ' Hs is declared inside the loop without an initializer. A J1
-                                    ' other than 6, 8, 10 or 12 therefore leaves it holding the
-                                    ' value from the last cell that set it, or 0 if no cell has
-                                    ' set it yet.
+                                    ' A J1 other than 6, 8, 10 or 12 gives Hs 0, so no depth.
                                     B = B * Hs
                                 Else
                                     A = 0
@@ -360,9 +359,10 @@ Partial Public Class Form1
                 Next
 
                 'REF: Coloca el escenario en la malla de frecuencias
+                ' A cancelled scenario, with only the cells reached before the stop computed, is
+                ' not added, and the run ends reporting the cancellation.
+                If varBoolCancelarProceso = True Then SalidaCol.Add(My.Resources.processCanceled) : Exit For
                 AMERes.AddScenario(Esce)
-                ' A cancelled scenario has already been added at this point, with only the cells
-                ' reached before the stop computed. The scenario loop ends afterwards.
                 Try
                     If varBoolCancelarProceso = True Then Exit For
                     ProgressBar1.Value = Esc
@@ -374,10 +374,13 @@ Partial Public Class Form1
             AMERes.Close()
             AMEPrin.Close()
             ProgressBar1.Value = ProgressBar1.Maximum
-            ' The list is empty after a cancellation too, so the caller reports processOK.
+            ' After a cancellation the list holds processCanceled, so the caller does not report
+            ' processOK.
             Return SalidaCol
 
         Catch Ex As Exception
+            AMERes.Close()
+            AMEPrin.Close()
             If RunCom Then
                 Me.PescaEventoHec(0, Ex.Message)
             Else
@@ -449,6 +452,7 @@ Partial Public Class Form1
                 MyAME.OpenRead(txtAME.Text)
                 MyAME.ReadScenario(1)
                 headerAME = MyAME.CurrentScenarioGridHeader(1, 1)
+                MyAME.Close()
                 Caja.JoinWith(headerAME.ToBoundingBox)
             End If
         End If

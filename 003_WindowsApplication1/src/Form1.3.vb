@@ -129,10 +129,10 @@ Partial Public Class Form1
             If Not txtDuracionHMSDet.Text.Length > 0 Then
                 Errores.Add(My.Resources.noDurationSpecified)
             Else
-                ' A number with a positive fractional part is rejected. "6.5" gives 6.5 - 6 = 0.5
-                ' and is flagged, while "6" gives 0 and passes. Int rounds down, so "-6.5" gives
-                ' -6.5 - (-7) = 0.5 and is flagged too.
-                If (CDbl(txtDuracionHMSDet.Text) - CDbl(Int(txtDuracionHMSDet.Text))) > 0 Then Errores.Add(My.Resources.durationNotInteger)
+                ' Text that is not a number, or a number with a positive fractional part, is
+                ' rejected. "6.5" gives 6.5 - 6 = 0.5 and is flagged, while "6" gives 0 and passes.
+                ' Int rounds down, so "-6.5" gives -6.5 - (-7) = 0.5 and is flagged too.
+                If Not IsNumeric(txtDuracionHMSDet.Text) OrElse (CDbl(txtDuracionHMSDet.Text) - CDbl(Int(txtDuracionHMSDet.Text))) > 0 Then Errores.Add(My.Resources.durationNotInteger)
             End If
 
             ' All ten distribution boxes must be filled before their values are added.
@@ -395,6 +395,7 @@ Partial Public Class Form1
                     ' ReadScenario(1) has to come first, so the points shown are those of the
                     ' first scenario's grid.
                     TempHead = AMEls.CurrentScenarioGridHeader(1, 1)
+                    AMEls.Close()
                     BBox.JoinWith(TempHead.ToBoundingBox())
                 End If
             ElseIf MetRacional_btn.Checked Then
@@ -403,6 +404,7 @@ Partial Public Class Form1
                     AMEls.OpenRead(txtAMEDet.Text)
                     AMEls.ReadScenario(1)
                     TempHead = AMEls.CurrentScenarioGridHeader(1, 1)
+                    AMEls.Close()
                     BBox.JoinWith(TempHead.ToBoundingBox())
                 End If
             End If

@@ -73,12 +73,6 @@ Partial Public Class Form1
             Try
             TXTError.Clear()
 
-            ' The old result is deleted so the existence check after the run reflects only this
-            ' run.
-            If My.Computer.FileSystem.FileExists(txtAMEResDet.Text) Then
-                My.Computer.FileSystem.DeleteFile(txtAMEResDet.Text)
-            End If
-
             Dim NomFinal As String
             NomFinal = txtAMEResDet.Text
 
@@ -159,6 +153,12 @@ Partial Public Class Form1
 
                 md.Abstract = md.Abstract & "Coefficient of variation: " & CoefVariacion.ToString
             End If
+
+            ' The old result is deleted so the existence check after the run reflects only this
+            ' run. This comes after the coefficient-of-variation prompt, whose cancel keeps it.
+            If My.Computer.FileSystem.FileExists(txtAMEResDet.Text) Then
+                My.Computer.FileSystem.DeleteFile(txtAMEResDet.Text)
+            End If
             Dim GastosTr As New ArrayList
 
             If MetHMS_btn.Checked Then
@@ -223,76 +223,76 @@ Partial Public Class Form1
                     Dim DiaIniP As Double = Int((DiaIniT - 1) / 24) + 1
                     Dim DiaFinP As Double = Int((DiaFinT - 1) / 24) + 1
 
-                    ' The limits are cumulative day counts of the months from February in a
-                    ' non-leap year (28, 59, 89, ...). A day of 334 or more matches no branch and
-                    ' leaves MesIni and DiaIni as set for the previous window.
-                    If DiaIniP < 28 Then
+                    ' The limits are the last days of the months from February in a non-leap year
+                    ' (28, 59, 89, ...), as days of the run. A day of 335 or more matches no branch
+                    ' and leaves MesIni and DiaIni as set for the previous window.
+                    If DiaIniP < 29 Then
                         MesIni = "FEB"
                         DiaIni = Int(DiaIniP)
-                    ElseIf DiaIniP > 27.5 And DiaIniP < 59 Then
+                    ElseIf DiaIniP > 28.5 And DiaIniP < 60 Then
                         MesIni = "MAR"
                         DiaIni = Int(DiaIniP) - 28
-                    ElseIf DiaIniP > 58.5 And DiaIniP < 89 Then
+                    ElseIf DiaIniP > 59.5 And DiaIniP < 90 Then
                         MesIni = "APR"
                         DiaIni = Int(DiaIniP) - 59
-                    ElseIf DiaIniP > 88.5 And DiaIniP < 120 Then
+                    ElseIf DiaIniP > 89.5 And DiaIniP < 121 Then
                         MesIni = "MAY"
                         DiaIni = Int(DiaIniP) - 89
-                    ElseIf DiaIniP > 119.5 And DiaIniP < 150 Then
+                    ElseIf DiaIniP > 120.5 And DiaIniP < 151 Then
                         MesIni = "JUN"
                         DiaIni = Int(DiaIniP) - 120
-                    ElseIf DiaIniP > 149.5 And DiaIniP < 181 Then
+                    ElseIf DiaIniP > 150.5 And DiaIniP < 182 Then
                         MesIni = "JUL"
                         DiaIni = Int(DiaIniP) - 150
-                    ElseIf DiaIniP > 180.5 And DiaIniP < 212 Then
+                    ElseIf DiaIniP > 181.5 And DiaIniP < 213 Then
                         MesIni = "AUG"
                         DiaIni = Int(DiaIniP) - 181
-                    ElseIf DiaIniP > 211.5 And DiaIniP < 242 Then
+                    ElseIf DiaIniP > 212.5 And DiaIniP < 243 Then
                         MesIni = "SEP"
                         DiaIni = Int(DiaIniP) - 212
-                    ElseIf DiaIniP > 241.5 And DiaIniP < 273 Then
+                    ElseIf DiaIniP > 242.5 And DiaIniP < 274 Then
                         MesIni = "OCT"
                         DiaIni = Int(DiaIniP) - 242
-                    ElseIf DiaIniP > 272.5 And DiaIniP < 303 Then
+                    ElseIf DiaIniP > 273.5 And DiaIniP < 304 Then
                         MesIni = "NOV"
                         DiaIni = Int(DiaIniP) - 273
-                    ElseIf DiaIniP > 302.5 And DiaIniP < 334 Then
+                    ElseIf DiaIniP > 303.5 And DiaIniP < 335 Then
                         MesIni = "DEC"
                         DiaIni = Int(DiaIniP) - 303
                     End If
 
-                    If DiaFinP < 28 Then
+                    If DiaFinP < 29 Then
                         MesFin = "FEB"
                         DiaFin = Int(DiaFinP)
-                    ElseIf DiaFinP > 27.5 And DiaFinP < 59 Then
+                    ElseIf DiaFinP > 28.5 And DiaFinP < 60 Then
                         MesFin = "MAR"
                         DiaFin = Int(DiaFinP) - 28
-                    ElseIf DiaFinP > 58.5 And DiaFinP < 89 Then
+                    ElseIf DiaFinP > 59.5 And DiaFinP < 90 Then
                         MesFin = "APR"
                         DiaFin = Int(DiaFinP) - 59
-                    ElseIf DiaFinP > 88.5 And DiaFinP < 120 Then
+                    ElseIf DiaFinP > 89.5 And DiaFinP < 121 Then
                         MesFin = "MAY"
                         DiaFin = Int(DiaFinP) - 89
-                    ElseIf DiaFinP > 119.5 And DiaFinP < 150 Then
+                    ElseIf DiaFinP > 120.5 And DiaFinP < 151 Then
                         MesFin = "JUN"
                         DiaFin = Int(DiaFinP) - 120
-                    ElseIf DiaFinP > 149.5 And DiaFinP < 181 Then
+                    ElseIf DiaFinP > 150.5 And DiaFinP < 182 Then
                         MesFin = "JUL"
                         DiaFin = Int(DiaFinP) - 150
-                    ElseIf DiaFinP > 180.5 And DiaFinP < 212 Then
+                    ElseIf DiaFinP > 181.5 And DiaFinP < 213 Then
                         MesFin = "AUG"
                         DiaFin = Int(DiaFinP) - 181
-                    ElseIf DiaFinP > 211.5 And DiaFinP < 242 Then
+                    ElseIf DiaFinP > 212.5 And DiaFinP < 243 Then
                         MesFin = "SEP"
                         DiaFin = Int(DiaFinP) - 212
-                    ElseIf DiaFinP > 241.5 And DiaFinP < 273 Then
+                    ElseIf DiaFinP > 242.5 And DiaFinP < 274 Then
                         MesFin = "OCT"
                         DiaFin = Int(DiaFinP) - 242
-                    ElseIf DiaFinP > 272.5 And DiaFinP < 303 Then
+                    ElseIf DiaFinP > 273.5 And DiaFinP < 304 Then
                         MesFin = "NOV"
                         DiaFin = Int(DiaFinP) - 273
 
-                    ElseIf DiaFinP > 302.5 And DiaFinP < 334 Then
+                    ElseIf DiaFinP > 303.5 And DiaFinP < 335 Then
                         MesFin = "DEC"
                         DiaFin = Int(DiaFinP) - 303
                     End If
@@ -375,6 +375,7 @@ Partial Public Class Form1
                 STRingControl.Close()
 
                 ' Se detecta que la corrida no existe en el archivo .run
+                ' Without the run there is no control file to rewrite, so the run ends here.
                 If Estado = False Then
                     If RunCom = True Then
 
@@ -382,6 +383,16 @@ Partial Public Class Form1
                     Else
                         MessageBox.Show(My.Resources.noRunFile, My.Application.Info.AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
+                    ame.Close()
+                    ToolStrip1.Enabled = True
+                    MenuStrip1.Enabled = True
+                    lblAvances.Visible = False
+                    ProgressBar1.Visible = False
+                    ProgressBar2.Visible = False
+                    btnCalcularDet.Enabled = True
+                    btnCancelarDet.Enabled = False
+                    cmdDibujarPend.Enabled = True
+                    Exit Sub
                 End If
 
                 ' Se captura el archivo de control
@@ -714,9 +725,9 @@ Partial Public Class Form1
                     Escenarios2(I).Frec = ame.Frequency(I)
                     Escenarios2(I).Gasto = 0
 
-                    ' Each call replaces TXTError, so the check after the loop sees only the list
-                    ' returned for the last scenario run.
-                    TXTError = Hec.EjecutarUnsteadyFlow(I, nudEscFinal.Value, miAMEDetallada, Escenarios2(I), md, txtAMEResDet.Text, NomFileLog)
+                    ' Each call's errors are added to TXTError, so the check after the loop sees
+                    ' those of every scenario run.
+                    TXTError.AddRange(Hec.EjecutarUnsteadyFlow(I, nudEscFinal.Value, miAMEDetallada, Escenarios2(I), md, txtAMEResDet.Text, NomFileLog))
 
                     'Terminada la corrida se eliminan los archivos de precipitación
                     IO.File.Delete(WorkingPath & "\" & "Escenario" & I & "_Duracion10_" & "Precipitacion" & txtPPrecip10Det.Text & ".asc")

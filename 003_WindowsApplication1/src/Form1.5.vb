@@ -533,9 +533,8 @@ Partial Public Class Form1
         Dim Y() As Double
         Dim num As Integer
 
+        Dim ntemp As Integer = FreeFile()
         Try
-
-            Dim ntemp As Integer = FreeFile()
 
             FileOpen(ntemp, NomArch, OpenMode.Input)
 
@@ -552,6 +551,7 @@ Partial Public Class Form1
             FileClose(ntemp)
 
         Catch ex As Exception
+            FileClose(ntemp)
             Msg.Add(My.Resources.errorsReadingQTR)
             Return Msg
         End Try

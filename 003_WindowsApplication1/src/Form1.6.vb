@@ -43,7 +43,7 @@ Partial Public Class Form1
         Dim i As Integer, cmdl As String
         For i = 0 To QueHay.Length - 1
             cmdl = UCase(QueHay(i))
-            If cmdl = "/PR" Then
+            If cmdl = "/PR" AndAlso i < QueHay.Length - 1 Then
                 If My.Computer.FileSystem.FileExists(QueHay(i + 1)) Then
                     ' Making the form visible here raises Load (CargaForma) before the project is
                     ' read. Otherwise the blank values that CargaForma writes into the text boxes
@@ -63,7 +63,7 @@ Partial Public Class Form1
         txtAMEHMSDet_TextChanged(Nothing, Nothing)
         For i = 0 To QueHay.Length - 1
             cmdl = UCase(QueHay(i))
-            If cmdl = "/ESCINI" Then
+            If cmdl = "/ESCINI" AndAlso i < QueHay.Length - 1 Then
                 ' The value is clamped first because setting NumericUpDown.Value outside
                 ' Minimum..Maximum throws. Val gives 0 for text that does not start with a number,
                 ' so "/ESCINI abc" ends up at Minimum when Minimum is above 0, and "12x" reads as
@@ -76,7 +76,7 @@ Partial Public Class Form1
                     nudEscInicial.Value = Val(QueHay(i + 1))
                 End If
                 i += 1
-            ElseIf cmdl = "/ESCFIN" Then
+            ElseIf cmdl = "/ESCFIN" AndAlso i < QueHay.Length - 1 Then
                 If Val(QueHay(i + 1)) > nudEscFinal.Maximum Then
                     nudEscFinal.Value = nudEscFinal.Maximum
                 ElseIf Val(QueHay(i + 1)) < nudEscFinal.Minimum Then

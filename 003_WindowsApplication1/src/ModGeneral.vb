@@ -87,7 +87,7 @@ Module ModGeneral
                 lector = New IO.StreamReader(DirGen)
                 escribir = New IO.StreamWriter(vt)
             Catch ex As Exception
-                Exit Sub
+                Throw
             End Try
 
             Do
