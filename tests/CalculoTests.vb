@@ -241,10 +241,13 @@ Public Class CalculoTests
         File.WriteAllText(Curva, "tres" & vbCrLf)
         Ventana.txtCurvaGasto.Text = Curva
         Ventana.txtDuracionHMSDet.Text = "dos"
+        For Each Caja As TextBox In Ventana.TableLayoutPanel1.Controls.OfType(Of TextBox)()
+            Caja.Text = If(Caja Is Ventana.txtPPrecip50Det, "diez", "10")
+        Next
         Dim Casos As New Dictionary(Of RadioButton, String()) From {
             {Ventana.MetHidrometrico_btn, {WindowsApplication1.My.Resources.noDeterminedNumberScenarios, WindowsApplication1.My.Resources.errorsReadingQTR}},
             {Ventana.MetRacional_btn, {WindowsApplication1.My.Resources.noCauceSelected}},
-            {Ventana.MetHMS_btn, {WindowsApplication1.My.Resources.noRunSpecified, WindowsApplication1.My.Resources.durationNotInteger}}}
+            {Ventana.MetHMS_btn, {WindowsApplication1.My.Resources.noRunSpecified, WindowsApplication1.My.Resources.durationNotInteger, WindowsApplication1.My.Resources.rainDistribTableIncomplete}}}
         For Each Caso In Casos
             Caso.Key.Checked = True
             Dim Textos As New List(Of String)

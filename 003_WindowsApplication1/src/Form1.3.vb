@@ -141,6 +141,9 @@ Partial Public Class Form1
                  txtPPrecip70Det.Text.Length <= 0 Or txtPPrecip80Det.Text.Length <= 0 Or txtPPrecip90Det.Text.Length <= 0 Or _
                  txtPPrecip100Det.Text.Length <= 0 Then
                 Errores.Add(My.Resources.rainDistribTableIncomplete)
+            ElseIf Not {txtPPrecip10Det, txtPPrecip20Det, txtPPrecip30Det, txtPPrecip40Det, txtPPrecip50Det, txtPPrecip60Det, txtPPrecip70Det, txtPPrecip80Det, txtPPrecip90Det, txtPPrecip100Det}.All(Function(Caja) IsNumeric(Caja.Text)) Then
+                ' A box that does not hold a number leaves the table as incomplete as an empty one.
+                Errores.Add(My.Resources.rainDistribTableIncomplete)
             Else
                 Dim suma As Double
                 suma = CDbl(txtPPrecip10Det.Text) + CDbl(txtPPrecip20Det.Text) + CDbl(txtPPrecip30Det.Text) + _
