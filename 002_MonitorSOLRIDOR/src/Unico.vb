@@ -33,7 +33,7 @@ Module Unico
         NumArc = FreeFile()
         Try
             FileOpen(NumArc, DirAplicacion & "\TmpDat.txt", OpenMode.Append, OpenAccess.ReadWrite, OpenShare.Shared)
-            PrintLine(NumArc, Format(Now, "hh:mm:ss dd/MM/yy") & vbTab & Mensaje)
+            PrintLine(NumArc, Format(Now, "HH:mm:ss dd/MM/yy") & vbTab & Mensaje)
             FileClose(NumArc)
         Catch
         End Try
@@ -63,7 +63,8 @@ Module Unico
             Minutos = Minutos - 1
         End If
         Segundos = Segundos - Minutos * 60
-        FormatoHora = Horas & ":" & Format(Minutos, "00") & ":" & Format(Segundos, "00")
+        ' The seconds left are below 60 and are cut to whole seconds, so 59.7 shows as 59.
+        FormatoHora = Horas & ":" & Format(Minutos, "00") & ":" & Format(Int(Segundos), "00")
     End Function
 
     ''' <summary>
