@@ -29,7 +29,7 @@ Partial Public Class Form1
                     ' empty. Answering Yes keeps scanning, so the question can come again for a
                     ' later empty cell.
                     If (DataGridView2oMasPtos.Rows(i).Cells(j).Value = "") And (DataGridView2oMasPtos.Rows(i).Cells(j).FormattedValue = "") Then
-                        If MsgBox("Aparentemente la tabla de 2+ puntos de entrada de caudal, parece no estar completa. Desea continuar con la simulación?", vbCritical + vbYesNo + vbQuestion, Nothing) = MsgBoxResult.No Then
+                        If MsgBox("Aparentemente la tabla de 2+ puntos de entrada de caudal, parece no estar completa. Desea continuar con la simulación?", vbYesNo + vbQuestion, Nothing) = MsgBoxResult.No Then
                             Exit Sub
                         End If
                     End If

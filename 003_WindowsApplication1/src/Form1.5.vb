@@ -748,6 +748,11 @@ Partial Public Class Form1
 
         Hora = Int(Tiempo) - Int(Tiempo / 24) * 24
         Minuto = (Tiempo - Int(Tiempo)) * 60
+        ' Minutes that round up to 60 carry into the next hour: 9.995 gives "1000".
+        If Minuto = 60 Then
+            Minuto = 0
+            Hora = (Hora + 1) Mod 24
+        End If
 
         If Hora < 10 Then
             CadHora = "0" & CStr(Hora)
