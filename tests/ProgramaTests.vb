@@ -18,14 +18,7 @@ Public Class ProgramaTests
         End While
         Assert.Contains("INICIO DE LA APLICACIÓN", File.ReadAllText(Log))
 
-        ' The first window found can be replaced by the program's final one while the keys are
-        ' sent, so they are sent again until the program ends.
-        Dim Termino As Boolean = False
-        For Intento As Integer = 1 To 5
-            Process.Start("xdotool", "search --sync --name ""IT-Inund"" windowfocus --sync sleep 1 key alt+f sleep 1 key x").WaitForExit(30000)
-            Termino = Programa.WaitForExit(6000)
-            If Termino Then Exit For
-        Next
+        Dim Termino As Boolean = Teclea("IT-Inund", "alt+f sleep 1 key x", Function() Programa.HasExited)
         If Not Termino Then Programa.Kill()
         Assert.True(Termino)
         Directory.Delete(Carpeta, True)
@@ -68,15 +61,7 @@ Public Class ProgramaTests
         Dim Inicio As New ProcessStartInfo(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "WindowsApplication1.exe")) With {.UseShellExecute = False}
         Inicio.EnvironmentVariables("MONO_HELP_VIEWER") = Visor
         Dim Programa As Process = Process.Start(Inicio)
-        ' Sent again while the keys may have gone to a window that the program then replaced.
-        For Intento As Integer = 1 To 5
-            Process.Start("xdotool", "search --sync --name ""IT-Inund.*[|]"" windowfocus --sync sleep 1 key alt+h sleep 1 key h").WaitForExit(30000)
-            Dim Limite As DateTime = Now.AddSeconds(6)
-            While Not File.Exists(Registro) AndAlso Now < Limite
-                Threading.Thread.Sleep(200)
-            End While
-            If File.Exists(Registro) Then Exit For
-        Next
+        Teclea("IT-Inund.*[|]", "alt+h sleep 1 key h", Function() File.Exists(Registro))
         Programa.Kill()
         Dim Ayuda As String = File.ReadAllText(Registro).Trim()
         Assert.Equal(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Ayuda", "Ayuda_IT-Inundacion.chm"), Ayuda)

@@ -97,6 +97,23 @@ Module Ventanas
         GetType(Control).GetMethod("OnDoubleClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(c, {EventArgs.Empty})
     End Sub
 
+    ''' <summary>
+    ''' Sends Teclas to the first window whose title matches Titulo, in another program, until
+    ''' Listo holds, up to five times: the window found first can be replaced by the program's
+    ''' final one while the keys are sent. True when Listo holds.
+    ''' </summary>
+    Function Teclea(ByVal Titulo As String, ByVal Teclas As String, ByVal Listo As Func(Of Boolean)) As Boolean
+        For Intento As Integer = 1 To 5
+            Process.Start("xdotool", "search --sync --name """ & Titulo & """ windowfocus --sync sleep 1 key " & Teclas).WaitForExit(30000)
+            Dim Limite As DateTime = Now.AddSeconds(6)
+            While Not Listo() AndAlso Now < Limite
+                Threading.Thread.Sleep(200)
+            End While
+            If Listo() Then Return True
+        Next
+        Return False
+    End Function
+
     ''' <summary>The CtrlHecRas of the main window.</summary>
     Function HecDe(ByVal Ventana As Form1) As CtrlHecRas
         Return CType(GetType(Form1).GetProperty("Hec", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Ventana), CtrlHecRas)
