@@ -422,9 +422,7 @@ Public Class CtrlHecRas
             GC.WaitForPendingFinalizers()
         End Try
 
-        Dim p() As Process = New Process(-1) {}
-
-        p = Process.GetProcessesByName("ras")
+        Dim p() As Process = Process.GetProcessesByName("ras")
         For i As Integer = 0 To p.Length - 1
             If InStr(p(i).MainModule.FileName, "\4.1.0\ras.exe") > 0 Then
                 Try
@@ -522,15 +520,12 @@ Public Class CtrlHecRas
     ''' the scenario grids to AMETarget, which the caller opens and closes. Escenario runs from 1 to
     ''' nEscenarios.
     ''' </summary>
-    Private Function ExtraeResultadosUnsteady(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMEFileNAme As String, ByVal AMETarget As AMENormal, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
+    Private Function ExtraeResultadosUnsteady(ByVal Escenario As Integer, ByVal nEscenarios As Integer, ByVal AMEFileName As String, ByVal AMETarget As AMENormal, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
 
         Dim NumeroTiempos As Integer
         Dim total As Integer
 
         Dim Errors As New ArrayList
-
-        Dim directorio As String = Path.GetDirectoryName(ProjectFile)
-        Dim omgFilename As String = Path.GetFileNameWithoutExtension(ProjectFile)
 
         Dim indexEmpty As Integer = 0
         Dim contEmpty As Integer = 0
@@ -640,7 +635,7 @@ Public Class CtrlHecRas
 
         RaiseEvent Avance(Escenario - 1, mvarRecursos.LabelExtractingResultsEnds & " (" & mvarRecursos.Scenario & " " & Escenario & "/" & nEscenarios & ")")
 
-        If AMEFileNAme = "" Then Return Errors
+        If AMEFileName = "" Then Return Errors
 
         ' md.NumInt is the number of intensities. Values outside 1 to 3 add no scenario, and
         ' intensity names must match the literals exactly after trimming.
@@ -648,7 +643,6 @@ Public Class CtrlHecRas
 
             Case 1
 
-                Dim nombre As String = directorio & "\" & omgFilename & "_" & Escenario & ".grd"
                 Dim GridTirante As New ModGRN(TipoVariable.Z_var)
 
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Flood depth" Then
@@ -669,7 +663,6 @@ Public Class CtrlHecRas
                 Dim Grid1 As New ModGRN(TipoVariable.Z_var)
                 Dim Grid2 As New ModGRN(TipoVariable.Z_var)
                 Dim Grid3 As New ModGRN(TipoVariable.Z_var)
-                Dim nombre As String = directorio & "\" & omgFilename & "_" & Escenario & ".grd"
 
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Flood depth" Or Trim(md.mvarIntensidades(1).Descripcion) = "Flood depth" Then Grid1 = CreaMalla(Escenario, mvarGeometria)
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Flow mean velocity" Or Trim(md.mvarIntensidades(1).Descripcion) = "Flow mean velocity" Then Grid2 = CreaMallaVelMedia(Escenario, mvarGeometria)
@@ -710,7 +703,6 @@ Public Class CtrlHecRas
                 Dim Grid1 As New ModGRN(TipoVariable.Z_var)
                 Dim Grid2 As New ModGRN(TipoVariable.Z_var)
                 Dim Grid3 As New ModGRN(TipoVariable.Z_var)
-                Dim nombre As String = directorio & "\" & omgFilename & "_" & Escenario & ".grd"
 
                 Grid1 = CreaMalla(Escenario, mvarGeometria)
                 Grid2 = CreaMallaVelMedia(Escenario, mvarGeometria)
@@ -739,17 +731,15 @@ Public Class CtrlHecRas
 
     ''' <summary>
     ''' Steady counterpart: reads every profile of every reach, then writes one scenario per profile
-    ''' to a new file at AMEFileNAme, opened and closed here. mvarDatosAME must hold entries
+    ''' to a new file at AMEFileName, opened and closed here. mvarDatosAME must hold entries
     ''' 1..nTotalProfiles, as set by ArmaArchivoPerfiles.
     ''' </summary>
-    Private Function ExtraeResultados(ByVal AMEFileNAme As String, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
+    Private Function ExtraeResultados(ByVal AMEFileName As String, ByVal md As WELTEZO.MetadatosCAPRA.MetaDatosCAPRA) As ArrayList
 
         Dim total As Integer
 
         Dim Errors As New ArrayList
 
-        Dim directorio As String = Path.GetDirectoryName(ProjectFile)
-        Dim omgFilename As String = Path.GetFileNameWithoutExtension(ProjectFile)
         Dim nTotalProfiles As Integer = hecras.SteadyFlow_nProfile
 
         Dim indexEmpty As Integer = 0
@@ -820,17 +810,16 @@ Public Class CtrlHecRas
 
         RaiseEvent Avance(100, mvarRecursos.LabelExtractingResultsEnds)
 
-        If AMEFileNAme = "" Then Return Errors
+        If AMEFileName = "" Then Return Errors
 
         Dim amehecras As AMENormal
         amehecras = New AMENormal(TipoAmenaza.Hidrogeologica, md.NumInt, 2, TipoDistribucion.Unvovariada, TipoVariable.Z_var, md)
-        amehecras.OpenWrite(AMEFileNAme)
+        amehecras.OpenWrite(AMEFileName)
 
         For conta = 1 To nTotalProfiles
 
             Select Case md.NumInt
                 Case 1
-                    Dim nombre As String = directorio & "\" & omgFilename & "_" & conta & ".grd"
                     Dim GridTirante As New ModGRN(TipoVariable.Z_var)
 
                     ' A profile with a discharge of 0 or less gets a 2 × 2 all-zero grid over the
@@ -852,7 +841,6 @@ Public Class CtrlHecRas
                 Case 2
                     Dim GridTirante As New ModGRN(TipoVariable.Z_var)
                     Dim GridVelMedia As New ModGRN(TipoVariable.Z_var)
-                    Dim nombre As String = directorio & "\" & omgFilename & "_" & conta & ".grd"
 
                     If mvarDatosAME(conta).Gasto <= 0 Then
                         GridTirante = CreaGRDCero(Limites(False))
@@ -1285,28 +1273,28 @@ Public Class CtrlHecRas
         ' the new file is appended to its end.
         For i = 0 To colcntr.Count - 1
 
-            Dim lnNmber As Integer
+            Dim numArchivo As Integer
             Dim raw As String
 
             If InStr(colcntr.Item(i).ToString, "Initial Storage") = 1 Then
 
-                lnNmber = FreeFile()
+                numArchivo = FreeFile()
 
-                FileOpen(lnNmber, mvarUnsteadyFlow, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
+                FileOpen(numArchivo, mvarUnsteadyFlow, OpenMode.Input, OpenAccess.Read, OpenShare.Shared)
 
-                Do Until EOF(lnNmber)
+                Do Until EOF(numArchivo)
 
-                    raw = LineInput(lnNmber)
+                    raw = LineInput(numArchivo)
                     If UCase(raw) = UCase(colcntr.Item(i).ToString) Then Exit Do
 
                 Loop
-                If EOF(lnNmber) Then
-                    FileClose(lnNmber)
-                    FileOpen(lnNmber, mvarUnsteadyFlow, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
-                    PrintLine(lnNmber, colcntr.Item(i).ToString)
+                If EOF(numArchivo) Then
+                    FileClose(numArchivo)
+                    FileOpen(numArchivo, mvarUnsteadyFlow, OpenMode.Append, OpenAccess.Write, OpenShare.Shared)
+                    PrintLine(numArchivo, colcntr.Item(i).ToString)
                 End If
 
-                FileClose(lnNmber)
+                FileClose(numArchivo)
 
             End If
         Next
@@ -1406,8 +1394,7 @@ Public Class CtrlHecRas
         '---> Recuperamos el archivo de cauces
         Dim cauces As GeomData = LeeGeometria(hecras.CurrentGeomFile)
 
-        '---> Sacamos directorio del proyecto y los tiempos necesarios para analizar los cauces
-        Dim directorio As String = Path.GetDirectoryName(ProjectFile)
+        '---> Sacamos los tiempos necesarios para analizar los cauces
         Dim indexEmpty As Integer = 0
         Dim contEmpty As Integer = 0
         Dim reaches As Integer = 0
@@ -1494,7 +1481,7 @@ Public Class CtrlHecRas
                                     ' A self-crossing polygon is reported with both river-station
                                     ' names and the node index. Any such error keeps Inicializa
                                     ' from marking the project ready.
-                                    errores.Add(mvarRecursos.ErrorSection(II.ToString, JJ.ToString, (contNodo - contEmpty - 1).ToString))
+                                    errores.Add(mvarRecursos.ErrorSection(II, JJ, (contNodo - contEmpty - 1).ToString))
                                 End If
 
                             Else
@@ -1505,7 +1492,7 @@ Public Class CtrlHecRas
                                 If cauces.Rio(contRio).Reach(contReach).RS(contNodo - 1).RS_Polygono.IsComplex(ErrorPtos) Then
                                     Dim II As String = Trim(hecras.Geometry.NodeRS(contRio, contReach, contNodo - 1))
                                     Dim JJ As String = Trim(hecras.Geometry.NodeRS(contRio, contReach, contNodo))
-                                    errores.Add(mvarRecursos.ErrorSection(II.ToString, JJ.ToString, (contNodo - 1).ToString))
+                                    errores.Add(mvarRecursos.ErrorSection(II, JJ, (contNodo - 1).ToString))
                                 End If
 
                             End If
@@ -1701,12 +1688,12 @@ Public Class CtrlHecRas
         Dim geometria As New StreamReader(Nomarch)
         Dim errores As New ArrayList
         Dim cauces As New ArrayList
-        Dim nlineas As String
+        Dim linea As String
         Dim datos() As String
         Dim nptos As Integer = 0
         Dim P1, P2, P3, P4 As String
         Dim PA1, PA2, PA3, PA4, PA5, PA6, PA7, PA8, PA9, PA10 As String
-        Dim Const1, Const2, Const3 As Integer
+        Dim indRio, indReach, indNodo As Integer
 
         Dim Geom_ As New GeomData
 
@@ -1734,54 +1721,54 @@ Public Class CtrlHecRas
 
         While geometria.EndOfStream = False
 
-            nlineas = geometria.ReadLine
+            linea = geometria.ReadLine
 
 
             ' The river and reach indexes persist until the next "River Reach=" line. Each node
             ' header and its data blocks must therefore follow their own river/reach line.
-            If Mid(nlineas, 1, 12) = "River Reach=" Then '---Ayuda a encontrar en Geom los Rio y los Reach
+            If Mid(linea, 1, 12) = "River Reach=" Then '---Ayuda a encontrar en Geom los Rio y los Reach
 
-                datos = Split(Mid(nlineas, 13, nlineas.Length - 12), ",")
-                Const1 = hecras.Geometry.RiverIndex(datos(0))
-                Const2 = hecras.Geometry.ReachIndex(Const1, datos(1))
+                datos = Split(Mid(linea, 13, linea.Length - 12), ",")
+                indRio = hecras.Geometry.RiverIndex(datos(0))
+                indReach = hecras.Geometry.ReachIndex(indRio, datos(1))
 
             End If
 
 
-            If Mid(nlineas, 1, 23) = "Type RM Length L Ch R =" Then '---Ayuda a encontrar en Geom los nodos
+            If Mid(linea, 1, 23) = "Type RM Length L Ch R =" Then '---Ayuda a encontrar en Geom los nodos
 
-                datos = Split(Mid(nlineas, 24, nlineas.Length - 23), ",")
+                datos = Split(Mid(linea, 24, linea.Length - 23), ",")
                 ' The second comma-separated field is the node's river station name, resolved to a
                 ' node index by the controller.
-                Const3 = hecras.Geometry.NodeIndex(Const1, Const2, datos(1))
+                indNodo = hecras.Geometry.NodeIndex(indRio, indReach, datos(1))
 
             End If
 
 
 
-            If Mid(nlineas, 1, 16) = "XS GIS Cut Line=" Then
+            If Mid(linea, 1, 16) = "XS GIS Cut Line=" Then
                 ' Cut-line rows hold two x,y pairs in four 16-character fields, so n points take
                 ' ceiling(n/2) rows. Five points use 3 rows, and the last row has one pair.
-                Dim numlinea As Integer = Mid(nlineas, 17, nlineas.Length - 16)
+                Dim numlinea As Integer = Mid(linea, 17, linea.Length - 16)
 
                 Dim cont As Integer = 1
 
                 For i As Integer = 1 To Math.Ceiling(numlinea / 2)
 
-                    nlineas = geometria.ReadLine
+                    linea = geometria.ReadLine
 
-                    P1 = Mid(nlineas, 1, 16)
-                    P2 = Mid(nlineas, 17, 16)
-                    P3 = Mid(nlineas, 33, 16)
-                    P4 = Mid(nlineas, 49, 16)
+                    P1 = Mid(linea, 1, 16)
+                    P2 = Mid(linea, 17, 16)
+                    P3 = Mid(linea, 33, 16)
+                    P4 = Mid(linea, 49, 16)
 
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = Val(P1)
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = Val(P2)
+                    Geom_.Rio(indRio).Reach(indReach).RS(indNodo).LinePoint(cont, 0) = Val(P1)
+                    Geom_.Rio(indRio).Reach(indReach).RS(indNodo).LinePoint(cont, 1) = Val(P2)
                     cont += 1
 
                     If Trim(P3) <> "" And Trim(P4) <> "" Then
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 0) = Val(P3)
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).LinePoint(cont, 1) = Val(P4)
+                        Geom_.Rio(indRio).Reach(indReach).RS(indNodo).LinePoint(cont, 0) = Val(P3)
+                        Geom_.Rio(indRio).Reach(indReach).RS(indNodo).LinePoint(cont, 1) = Val(P4)
                         cont += 1
                     End If
 
@@ -1789,53 +1776,53 @@ Public Class CtrlHecRas
 
             End If
 
-            If Mid(nlineas, 1, 10) = "#Sta/Elev=" Then
+            If Mid(linea, 1, 10) = "#Sta/Elev=" Then
                 ' Station/elevation rows hold five pairs in ten 8-character fields, so 12 pairs
                 ' take 3 rows and the last row has two pairs. Pairs 3 to 5 are read only when pair
                 ' 2 is present.
-                nptos = Mid(nlineas, 11, nlineas.Length - 10)
+                nptos = Mid(linea, 11, linea.Length - 10)
                 Dim cont As Integer = 1
-                ReDim Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(nptos, 1)
+                ReDim Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(nptos, 1)
 
                 For i As Integer = 1 To Math.Ceiling(nptos / 5)
 
-                    nlineas = geometria.ReadLine
+                    linea = geometria.ReadLine
 
-                    PA1 = Mid(nlineas, 1, 8)
-                    PA2 = Mid(nlineas, 9, 8)
-                    PA3 = Mid(nlineas, 17, 8)
-                    PA4 = Mid(nlineas, 25, 8)
-                    PA5 = Mid(nlineas, 33, 8)
-                    PA6 = Mid(nlineas, 41, 8)
-                    PA7 = Mid(nlineas, 49, 8)
-                    PA8 = Mid(nlineas, 57, 8)
-                    PA9 = Mid(nlineas, 65, 8)
-                    PA10 = Mid(nlineas, 73, 8)
+                    PA1 = Mid(linea, 1, 8)
+                    PA2 = Mid(linea, 9, 8)
+                    PA3 = Mid(linea, 17, 8)
+                    PA4 = Mid(linea, 25, 8)
+                    PA5 = Mid(linea, 33, 8)
+                    PA6 = Mid(linea, 41, 8)
+                    PA7 = Mid(linea, 49, 8)
+                    PA8 = Mid(linea, 57, 8)
+                    PA9 = Mid(linea, 65, 8)
+                    PA10 = Mid(linea, 73, 8)
 
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA1)
-                    Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA2)
+                    Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 0) = Val(PA1)
+                    Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 1) = Val(PA2)
                     cont += 1
 
                     If Trim(PA3) <> "" And Trim(PA4) <> "" Then
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA3)
-                        Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA4)
+                        Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 0) = Val(PA3)
+                        Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 1) = Val(PA4)
                         cont += 1
 
                         If Trim(PA5) <> "" And Trim(PA6) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA5)
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA6)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 0) = Val(PA5)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 1) = Val(PA6)
                             cont += 1
                         End If
 
                         If Trim(PA7) <> "" And Trim(PA8) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA7)
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA8)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 0) = Val(PA7)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 1) = Val(PA8)
                             cont += 1
                         End If
 
                         If Trim(PA9) <> "" And Trim(PA10) <> "" Then
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 0) = Val(PA9)
-                            Geom_.Rio(Const1).Reach(Const2).RS(Const3).Stat_Elev(cont, 1) = Val(PA10)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 0) = Val(PA9)
+                            Geom_.Rio(indRio).Reach(indReach).RS(indNodo).Stat_Elev(cont, 1) = Val(PA10)
                             cont += 1
                         End If
 
@@ -2021,7 +2008,7 @@ Public Class CtrlHecRas
                 Array.Copy(G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz, Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz, G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz.Length)
 
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_PointType = New PointType(cvertices) {}
-                Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype = New PointType(cvertices) {}
+                Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType = New PointType(cvertices) {}
 
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).EspejoAguaMD = New PointType
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).EspejoAguaMI = New PointType
@@ -2060,17 +2047,17 @@ Public Class CtrlHecRas
                     Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz(cx, 2)
 
                     '---> Armamos la velocidad media
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype(cx) = New PointType
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz(cx, 0)
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz(cx, 1)
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType(cx) = New PointType
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz(cx, 0)
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_xyz(cx, 1)
 
                     ' The single section mean velocity is given to every wet vertex and 0 to dry
                     ' ones. The velocity grid therefore has the same wetted footprint as the depth
                     ' grid.
                     If Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_PointType(cx).z > 0 Then
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia
                     Else
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_Pointype(cx).z = 0
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).VelMedia_PointType(cx).z = 0
                     End If
 
                     If Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).EspejoAguaMD Is Tvertices And tiranteY > 0 Then Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).EspejoAguaMD = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Escenario).Tirante_PointType(cx)
@@ -2155,7 +2142,7 @@ Public Class CtrlHecRas
                     Array.Copy(G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz, Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz, G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz.Length)
 
                     Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_PointType = New PointType(cvertices) {}
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype = New PointType(cvertices) {}
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType = New PointType(cvertices) {}
                     Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).EspejoAguaMD = New PointType
                     Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).EspejoAguaMI = New PointType
 
@@ -2187,14 +2174,14 @@ Public Class CtrlHecRas
                         Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_PointType(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 1)
                         Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 2)
 
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype(cx) = New PointType
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 0)
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 1)
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType(cx) = New PointType
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 0)
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_xyz(cx, 1)
 
                         If Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_PointType(cx).z > 0 Then
-                            Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia
+                            Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia
                         Else
-                            Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_Pointype(cx).z = 0
+                            Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).VelMedia_PointType(cx).z = 0
                         End If
 
                         If Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).EspejoAguaMD Is Tvertices And tiranteY > 0 Then Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).EspejoAguaMD = Tgrid.Rio(Rio).Reach(Reach).RS(ii).EscenarioUnsteady(Escenario).TiempoUnsteady(Tiempos).Tirante_PointType(cx)
@@ -2262,7 +2249,7 @@ Public Class CtrlHecRas
                 Array.Copy(G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz, Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz, G.Rio(Rio).Reach(Reach).RS(ii).XS_xyz.Length)
 
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_PointType = New PointType(cvertices) {}
-                Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype = New PointType(cvertices) {}
+                Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType = New PointType(cvertices) {}
 
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).EspejoAguaMD = New PointType
                 Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).EspejoAguaMI = New PointType
@@ -2295,14 +2282,14 @@ Public Class CtrlHecRas
                     Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz(cx, 2)
 
                     '---> Armamos la velocidad media
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype(cx) = New PointType
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz(cx, 0)
-                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz(cx, 1)
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType(cx) = New PointType
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType(cx).x = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz(cx, 0)
+                    Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType(cx).y = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_xyz(cx, 1)
 
                     If Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_PointType(cx).z > 0 Then
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType(cx).z = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia
                     Else
-                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_Pointype(cx).z = 0
+                        Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).VelMedia_PointType(cx).z = 0
                     End If
 
                     If Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).EspejoAguaMD Is Tvertices And tiranteY > 0 Then Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).EspejoAguaMD = Tgrid.Rio(Rio).Reach(Reach).RS(ii).Perfil(Prof).Tirante_PointType(cx)
@@ -2449,7 +2436,7 @@ Public Class CtrlHecRas
                                     p0 = GridVelMedia.GetCoordinates(tx, ty)
 
                                     If G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc).RS_Polygono.InsidePol(p0) Then
-                                        Dim valor As Double = InterpolaSecciones(p0, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc).Perfil(Prof).VelMedia_Pointype, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).Perfil(Prof).VelMedia_Pointype)
+                                        Dim valor As Double = InterpolaSecciones(p0, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc).Perfil(Prof).VelMedia_PointType, G.Rio(cont_rio).Reach(cont_reach).RS(cont_secc + 1 + indmas1).Perfil(Prof).VelMedia_PointType)
                                         GridVelMedia.SetZValue(tx, ty, valor)
                                     End If
 
@@ -2774,8 +2761,6 @@ Public Class CtrlHecRas
         esc.mvarGrids(2, 1) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderVelMedia)
         esc.mvarGrids(2, 2) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderVelMedia)
 
-        Dim V1 As New RandomFunctions.VariableAleatoria
-        V1.Tipo = RandomFunctions.TipoDistribucion.LogNormal
 
         For ty = 1 To GridTirante.Ny
 
@@ -2819,8 +2804,6 @@ Public Class CtrlHecRas
         esc.mvarGrids(3, 1) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderTiempoResid)
         esc.mvarGrids(3, 2) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderTiempoResid)
 
-        Dim V1 As New RandomFunctions.VariableAleatoria
-        V1.Tipo = RandomFunctions.TipoDistribucion.LogNormal
 
         For ty = 1 To GridTirante.Ny
 
@@ -2859,8 +2842,6 @@ Public Class CtrlHecRas
         esc.mvarGrids(1, 1) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderTirante)
         esc.mvarGrids(1, 2) = New ModGRN(Enumeraciones.TipoVariable.Z_var, HeaderTirante)
 
-        Dim V1 As New RandomFunctions.VariableAleatoria
-        V1.Tipo = RandomFunctions.TipoDistribucion.LogNormal
 
         For ty = 1 To Grid.Ny
 
@@ -3250,9 +3231,7 @@ Public Class CtrlHecRas
     Public Sub New()
 
         '--- Matamos todos los procesos ras.exe que pudieran existir en el sistema.
-        Dim p() As Process = New Process(-1) {}
-
-        p = Process.GetProcessesByName("ras")
+        Dim p() As Process = Process.GetProcessesByName("ras")
         For i As Integer = 0 To p.Length - 1
             If InStr(p(i).MainModule.FileName, "\4.1.0\ras.exe") > 0 Then p(i).Kill()
         Next
@@ -3275,7 +3254,6 @@ Public Class CtrlHecRas
         hecras.ShowRas()
 
         '--- Ponemos maxima prioridad de ejecucion a HECRAS
-        p = New Process(-1) {}
         p = Process.GetProcessesByName("ras")
 
         ' Only the first process named ras gets high priority.

@@ -61,7 +61,7 @@ End Structure
 
     Public Tirante_xyz As Double(,)
     Public Tirante_PointType() As PointType
-    Public VelMedia_Pointype() As PointType
+    Public VelMedia_PointType() As PointType
     Public Rs_Tri As List(Of Triangulo)
 
     Public CotaAgua As Double
