@@ -2,7 +2,7 @@ Module Unico
 
     Public NomFileLog As String = My.Computer.FileSystem.GetParentPath(Application.ExecutablePath) & "\LogCom.log"
     Public Inicio As DateTime = Now
-    Public DirAplicacion As String = My.Computer.FileSystem.GetParentPath(Application.ExecutablePath.ToString)
+    Public DirAplicacion As String = My.Computer.FileSystem.GetParentPath(Application.ExecutablePath)
     Public Sub Retardo(ByVal Segundos As Single, Optional ByVal AceptaDo As Boolean = False)
         Dim Inicio As DateTime = Now
         ' Now.ToOADate counts in days, so the delay becomes days: 2 seconds is 2/86400, about
