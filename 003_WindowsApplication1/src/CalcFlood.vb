@@ -72,7 +72,7 @@ Public Class Flood2D
         ReDim V(Nx, Ny)
         Dim st As New Status
         Dim TRef As Double = 0
-        Dim temp0 As Double = DateAndTime.Timer
+        Dim tInicio As Double = DateAndTime.Timer
         Dim tNow As Double = DateAndTime.Timer
         Dim GastoPico As Double = Math.Abs(Me.GetGastoPico())
         Dim VolAcumuladoEnt As Double = 0
@@ -183,7 +183,7 @@ Public Class Flood2D
                     eB = Dt / 2 / DyEnMetros
                 End If
                 st.TiempoCiCf += DateAndTime.Timer - TRef
-                st.TiempoTranscurrido = DateAndTime.Timer - temp0
+                st.TiempoTranscurrido = DateAndTime.Timer - tInicio
                 st.TiempoEtapa = DateAndTime.Timer - tNow
                 TRef = DateAndTime.Timer
                 ' Progress is raised only after more than Me.TRef seconds of wall-clock time. The
@@ -207,7 +207,7 @@ Public Class Flood2D
                 If cancelProcess Then cancelProcess = False : Errores.Add("Process canceled by user") : Exit Do
             Loop While Tact <= Tmax
 
-            st.TiempoTranscurrido = DateAndTime.Timer - temp0
+            st.TiempoTranscurrido = DateAndTime.Timer - tInicio
             st.Continuidad = Continuidad / (VolAcumuladoEnt + 1.0E-40)
             st.Avance = 1
             st.SumaHNegativos = VolNeg
@@ -366,13 +366,13 @@ Public Class Flood2D
         Dim R2 As Double = Math.Abs((Gh.Ancho ^ 2 * (2 - s) / 4 / s))
         Dim za As Double = -Math.Sqrt(R2 - Gh.Ancho * Gh.Ancho / 4)
         ' At distance Ancho/2 from the centre the height is exactly Zini.
-        Dim Zero As Double = Zini - za
+        Dim Z0 As Double = Zini - za
         Dim A As New PointType(Topo.Xlo + Topo.Ancho / 2, Topo.Ylo + Topo.Alto / 2, 0)
         For i = 1 To Topo.Nx
             For j = 1 To Topo.Ny
                 Dim Pt As PointType = Topo.GetCoordinates(i, j)
                 Dim D As Double = (Pt - A).Magnitud
-                Dim Z As Double = Zero - Math.Sqrt(R2 - D ^ 2)
+                Dim Z As Double = Z0 - Math.Sqrt(R2 - D ^ 2)
                 Topo.SetZValue(i, j, Z)
             Next
         Next
@@ -406,8 +406,7 @@ Public Class Flood2D
         Dim Xhi As Double = (MaxI - 1) * MallaCalculo.Dx + MallaCalculo.Xlo
         Dim Ylo As Double = (MinJ - 1) * MallaCalculo.Dy + MallaCalculo.Ylo
         Dim Yhi As Double = (MaxJ - 1) * MallaCalculo.Dy + MallaCalculo.Ylo
-        Dim G As New GridHeader(MaxI - MinI + 1, MaxJ - MinJ + 1, Xlo, Xhi, Ylo, Yhi, 1.0E+20, -1.0E+20)
-        Return G
+        Return New GridHeader(MaxI - MinI + 1, MaxJ - MinJ + 1, Xlo, Xhi, Ylo, Yhi, 1.0E+20, -1.0E+20)
     End Function
     Public Function GetGastoPico() As Double
         Dim Suma As Double = 0

@@ -116,9 +116,8 @@ Partial Public Class Form1
                 ' ends the run; the hazard parameter controls stay disabled and AmeCalculado stays
                 ' False.
                 If InputClass.InputBox(My.Resources.lblCoefVarForm, My.Resources.lblCoefVar, CoefVar) = System.Windows.Forms.DialogResult.OK Then
-                    Dim CoefVarStrn As String = CoefVar
-                    If IsNumeric(CoefVarStrn) Then
-                        CoefVariacion = CSng(CoefVarStrn)
+                    If IsNumeric(CoefVar) Then
+                        CoefVariacion = CSng(CoefVar)
                     Else
                         TXTError.Add(My.Resources.errorCoefVar)
                         MsgBox(My.Resources.errorCoefVar, MsgBoxStyle.Critical, My.Resources.processEndWithErrors)
@@ -586,8 +585,6 @@ Partial Public Class Form1
                 ' is out of range.
                 Dim STRWrun As New StreamWriter(RunFile)
                 For i As Integer = 0 To RunArray.Count - 1
-                    Dim name2 As String = Mid(RunArray.Item(i), 1, 33)
-
                     If Mid(RunArray.Item(i), 1, 33) = "Run: " & Corrida Then
 
                         RunArray.Item(i + 3) = "     DSS File: " & DSSFile
@@ -688,14 +685,14 @@ Partial Public Class Form1
                 Dim FileFreeNumber As Integer = FreeFile()
                 FileOpen(FileFreeNumber, WorkingPath & "\" & "Compute.script", OpenMode.Output)
                 PrintLine(FileFreeNumber, "from hms.model.JythonHms import *")
-                PrintLine(FileFreeNumber, "OpenProject(" & Chr(34) & Name & Chr(34) & "," & Chr(34) & WorkingPath & Chr(34) & ")")
-                PrintLine(FileFreeNumber, "Compute(" & Chr(34) & Corrida & Chr(34) & ")")
+                PrintLine(FileFreeNumber, "OpenProject(" & ControlChars.Quote & Name & ControlChars.Quote & "," & ControlChars.Quote & WorkingPath & ControlChars.Quote & ")")
+                PrintLine(FileFreeNumber, "Compute(" & ControlChars.Quote & Corrida & ControlChars.Quote & ")")
                 PrintLine(FileFreeNumber, "Exit(1)")
                 FileClose(FileFreeNumber)
 
                 Dim FileFreeNumber2 As Integer = FreeFile()
                 FileOpen(FileFreeNumber2, WorkingPath & "\" & "Compute.bat", OpenMode.Output)
-                PrintLine(FileFreeNumber2, "cd " & Chr(34) & HMSPath & Chr(34))
+                PrintLine(FileFreeNumber2, "cd " & ControlChars.Quote & HMSPath & ControlChars.Quote)
                 PrintLine(FileFreeNumber2, "hec-hms.cmd -s " & WorkingPath & "\Compute.script")
                 FileClose(FileFreeNumber2)
 
@@ -819,10 +816,10 @@ Partial Public Class Form1
                 If MetodoDet = "HMS" Then
                     Dim ame As New AMENormal
                     ame.OpenRead(txtAMEHMSDet.Text)
-                    NumericUpDown1.Maximum = CInt(ame.NumScenarios)
+                    NumericUpDown1.Maximum = ame.NumScenarios
                     ame.Close()
                 Else
-                    NumericUpDown1.Maximum = CInt(UBound(Escenarios))
+                    NumericUpDown1.Maximum = UBound(Escenarios)
                 End If
 
 
@@ -832,14 +829,14 @@ Partial Public Class Form1
             Else
                 ' Errors go to Errores.err beside the result file; OpenMode.Output replaces any
                 ' earlier file, and Nothing entries are skipped.
-                Dim MessageBoxText As String = IO.Path.GetDirectoryName(txtAMEResDet.Text) & "\Errores.err"
+                Dim ArchivoErrores As String = IO.Path.GetDirectoryName(txtAMEResDet.Text) & "\Errores.err"
                 If RunCom = True Then
-                    PescaEventoHec(0, My.Resources.processEndWithErrors & vbNewLine & My.Resources.seeFile & MessageBoxText)
+                    PescaEventoHec(0, My.Resources.processEndWithErrors & vbNewLine & My.Resources.seeFile & ArchivoErrores)
                 Else
-                    MessageBox.Show(My.Resources.processEndWithErrors & vbNewLine & My.Resources.seeFile & MessageBoxText, My.Application.Info.AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Error)
+                    MessageBox.Show(My.Resources.processEndWithErrors & vbNewLine & My.Resources.seeFile & ArchivoErrores, My.Application.Info.AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 End If
                 Dim ErrorArchivo As Integer = FreeFile()
-                FileOpen(ErrorArchivo, MessageBoxText, OpenMode.Output, OpenAccess.Write)
+                FileOpen(ErrorArchivo, ArchivoErrores, OpenMode.Output, OpenAccess.Write)
 
                 For i = 1 To TXTError.Count
                     If Not IsNothing(TXTError.Item(i - 1)) Then

@@ -151,8 +151,7 @@ Partial Public Class Form1
                     If Mid(PtosCondFronteraUnsteady(i - 1), 35 + a, 1) = "," Then
                         FlagPalabra = True
                     Else
-                        Dim unValor As String = DataGridView2oMasPtos.Rows(i - 1).Cells(2).Value.ToString
-                        DataGridView2oMasPtos.Rows(i - 1).Cells(2).Value = unValor & Mid(PtosCondFronteraUnsteady(i - 1), 35 + a, 1)
+                        DataGridView2oMasPtos.Rows(i - 1).Cells(2).Value = DataGridView2oMasPtos.Rows(i - 1).Cells(2).Value.ToString & Mid(PtosCondFronteraUnsteady(i - 1), 35 + a, 1)
                         a = a + 1
                     End If
                 End While

@@ -94,7 +94,6 @@ Partial Public Class Form1
             Dim b As Integer = Shell(HMSFolder + "\ExeAsc2Dss" & Indice & ".bat", vbHide, True)
             Dim vecProcess As Process()
             Do
-                vecProcess = New Process() {}
                 vecProcess = System.Diagnostics.Process.GetProcessesByName("asc2dssGrid.exe")
             Loop While vecProcess.Length > 0
 
@@ -145,9 +144,9 @@ Partial Public Class Form1
         FactorN.ReadGRNFromFile(txtFNDet.Text)
 
         Dim LimTopo As New ModTopo
-        Dim UTMy As Double
+        Dim Alt_Pto As Double
         Dim Alt_AUp As Single
-        Dim Segundos As Single
+        Dim PendienteTramo As Single
         Dim PtoAUp As New Shape
         Dim PtUTMAup As New PointType
         Dim PtUTMAbj As New PointType
@@ -205,8 +204,8 @@ Partial Public Class Form1
             RegCauce = Cauces.RecordDBF
             PtosProy(1).x = RegCauce.Valor(campoX_Int)
             PtosProy(1).y = RegCauce.Valor(campoY_Int)
-            Dim Area_Draindm2Total As Double = 0
-            Dim Area_Draindm2Tramo As Double = 0
+            Dim LongitudCauce As Double = 0
+            Dim SumaLongRaizPend As Double = 0
             Dim Alt_AUpDouble As Double
 
             'OBTENGO EL PTO AUP
@@ -241,23 +240,23 @@ Partial Public Class Form1
             For IndicePtoCauce As Integer = Tramo_Int + ConvencionSignos To PtoIni Step ConvencionSignos
 
                 PtUTMAup = Cauces.RecordSHP.GetPoint(IndicePtoCauce)
-                UTMy = LimTopo.SacaAltitud(PtUTMAup, TipoInterpolacion.BICUADRATIC)
-                If Double.IsNaN(UTMy) Then
+                Alt_Pto = LimTopo.SacaAltitud(PtUTMAup, TipoInterpolacion.BICUADRATIC)
+                If Double.IsNaN(Alt_Pto) Then
                     MsgAuxiliar.Add(My.Resources.pointOutTopo & PtUTMAup.x.ToString & ", " & PtUTMAup.y.ToString)
                 End If
                 Longitud = PointType.DistanceKm(PtUTMAbj, PtUTMAup) * 1000 + Longitud
 
                 ' A reach closes only where the point is lower than the last accepted altitude, so
-                ' Segundos is always positive and its square root is defined. Flat or rising
+                ' PendienteTramo is always positive and its square root is defined. Flat or rising
                 ' points only add their length, and that length is spread over the next drop.
-                If ((Alt_AUp > UTMy) Or (IndicePtoCauce = PtoIni And Alt_AUp > UTMy)) Then
+                If ((Alt_AUp > Alt_Pto) Or (IndicePtoCauce = PtoIni And Alt_AUp > Alt_Pto)) Then
 
-                    Segundos = (Alt_AUp - UTMy) / Longitud
+                    PendienteTramo = (Alt_AUp - Alt_Pto) / Longitud
 
-                    Area_Draindm2Tramo = Longitud / Math.Sqrt(Segundos) + Area_Draindm2Tramo
-                    Area_Draindm2Total = Longitud + Area_Draindm2Total
+                    SumaLongRaizPend = Longitud / Math.Sqrt(PendienteTramo) + SumaLongRaizPend
+                    LongitudCauce = Longitud + LongitudCauce
 
-                    Alt_AUp = UTMy
+                    Alt_AUp = Alt_Pto
                     Longitud = 0
 
                 End If
@@ -270,19 +269,15 @@ Partial Public Class Form1
             ' sum of Longitud/√slope over the reaches. Two 1000 m reaches at 0.04 and 0.01 give
             ' (2000 / (5000 + 10000))² ≈ 0.0178. If no point ever drops below the running
             ' altitude, both sums stay 0 and the proposed value is NaN.
-            Dim PendienteCauce As Double = (Area_Draindm2Total / Area_Draindm2Tramo) ^ 2
+            Dim PendienteCauce As Double = (LongitudCauce / SumaLongRaizPend) ^ 2
 
             Dim PendienteCauceString As String = PendienteCauce.ToString
-            Dim OutStr As String
-            Dim Pend As String
 
             ' The accepted slope is read back from PendienteCauceString. A cancelled dialog or a
             ' non-numeric entry ends the run with Nothing and a message in msg.
             If InputClass.InputBox(My.Resources.lblSlopeForm, My.Resources.lblSlope, PendienteCauceString) = DialogResult.OK Then
-                Pend = PendienteCauceString
-                If IsNumeric(Pend) Then
-                    OutStr = Pend
-                    PendienteCauce = CDbl(Pend)
+                If IsNumeric(PendienteCauceString) Then
+                    PendienteCauce = CDbl(PendienteCauceString)
                 Else
                     msg.Add(My.Resources.errorsSlope)
                     Return Nothing
@@ -302,7 +297,7 @@ Partial Public Class Form1
             Dim Tc_KirpichResultado As Double
             ' Kirpich with L in metres, since (L/√S)^0.77 equals L^0.77·S^−0.385. L = 2000 m and S
             ' = 0.0178 give about 0.53. Only this value feeds the unit hydrograph below.
-            Tc_KirpichResultado = 0.0003245 * (Area_Draindm2Total / Math.Sqrt(PendienteCauce)) ^ 0.77
+            Tc_KirpichResultado = 0.0003245 * (LongitudCauce / Math.Sqrt(PendienteCauce)) ^ 0.77
 
             '-------------------------------------------------------------------------------------------------
             'CALCULO DE GASTO TC GIANDOTTI 3.6 * TC = L /(Vm*1000). El 3.6 es para pasar de segundos a horas 
@@ -311,38 +306,38 @@ Partial Public Class Form1
             Dim Tc_TemperaturadSM0_7Resultado As Double
             Dim Tc_GiandottiResultado As Double
             Dim Tc_ClarkResultado As Double
-            Tc_TemperaturaSResultado = ((4 * Math.Sqrt(Area_Draindm2)) + (1.5 * Area_Draindm2Total / 1000)) / ((0.8 * Math.Sqrt(324))) / 60
-            Tc_TemperaturadSM0_7Resultado = 1.44 * (Area_Draindm2Total * 0.6 * PendienteCauce) ^ 0.467 / 60
-            Tc_GiandottiResultado = 1.1410000000000002 * Area_Draindm2Total ^ 0.5 * (PendienteCauce * 100) ^ (-1 / 3) / 60
-            Tc_ClarkResultado = 258.69 * Area_Draindm2Total ^ 0.8 * 2.306593633342465 / (1900 * (PendienteCauce * 100) ^ 0.5) / 60
+            Tc_TemperaturaSResultado = ((4 * Math.Sqrt(Area_Draindm2)) + (1.5 * LongitudCauce / 1000)) / ((0.8 * Math.Sqrt(324))) / 60
+            Tc_TemperaturadSM0_7Resultado = 1.44 * (LongitudCauce * 0.6 * PendienteCauce) ^ 0.467 / 60
+            Tc_GiandottiResultado = 1.1410000000000002 * LongitudCauce ^ 0.5 * (PendienteCauce * 100) ^ (-1 / 3) / 60
+            Tc_ClarkResultado = 258.69 * LongitudCauce ^ 0.8 * 2.306593633342465 / (1900 * (PendienteCauce * 100) ^ 0.5) / 60
 
             'TC para el pico del hidrograma unitario -------------------------------------------------------------
-            Dim Tp_Segundos, Tc_Segundos, Tb_Segundos, Tr_Segundos As Double
+            Dim Tp_Horas, Tc_Horas, Tb_Horas, Tr_Horas As Double
 
-            Tc_Segundos = Tc_KirpichResultado
+            Tc_Horas = Tc_KirpichResultado
             ' Tp is Tc/2 + 0.6·Tc up to an AREA value of 250, otherwise √Tc + 0.6·Tc. Then Tr =
             ' 1.67·Tp and Tb = 2.67·Tp. Tc = 0.533 gives Tp ≈ 0.586, Tr ≈ 0.979 and Tb ≈ 1.565.
             If Area_Draindm2 <= 250 Then
-                Tp_Segundos = Tc_Segundos / 2 + 0.6 * Tc_Segundos
+                Tp_Horas = Tc_Horas / 2 + 0.6 * Tc_Horas
             Else
-                Tp_Segundos = Math.Sqrt(Tc_Segundos) + 0.6 * Tc_Segundos
+                Tp_Horas = Math.Sqrt(Tc_Horas) + 0.6 * Tc_Horas
             End If
-            Tr_Segundos = 1.67 * Tp_Segundos
-            Tb_Segundos = Tp_Segundos + Tr_Segundos
+            Tr_Horas = 1.67 * Tp_Horas
+            Tb_Horas = Tp_Horas + Tr_Horas
 
 
             Dim HidrogramaUnitario As New HidrogramaUnitario_Form
 
-            HidrogramaUnitario.CargaTiempos(Tc_Segundos, Tp_Segundos, Tr_Segundos, Tb_Segundos)
+            HidrogramaUnitario.CargaTiempos(Tc_Horas, Tp_Horas, Tr_Horas, Tb_Horas)
             HidrogramaUnitario.DialogoHidrograma()
 
             ' Values edited in the dialog replace the computed times. Closing it without
             ' continuing ends the run with Nothing.
             If HidrogramaUnitario.Continuar Then
-                Tp_Segundos = CDbl(HidrogramaUnitario.Tp_tbx.Text)
-                Tr_Segundos = CDbl(HidrogramaUnitario.Tr_tbx.Text)
-                Tb_Segundos = CDbl(HidrogramaUnitario.Tb_tbx.Text)
-                Tc_Segundos = CDbl(HidrogramaUnitario.Tc_tbx.Text)
+                Tp_Horas = CDbl(HidrogramaUnitario.Tp_tbx.Text)
+                Tr_Horas = CDbl(HidrogramaUnitario.Tr_tbx.Text)
+                Tb_Horas = CDbl(HidrogramaUnitario.Tb_tbx.Text)
+                Tc_Horas = CDbl(HidrogramaUnitario.Tc_tbx.Text)
             Else
                 msg.Add(My.Resources.errorsHydrogram)
                 Return Nothing
@@ -353,10 +348,10 @@ Partial Public Class Form1
                 "Hydrological Parameters" & vbCrLf & _
                 "  Mean Slope: " & PendienteCauce & vbCrLf & _
                 "  Unitary Hidrograph" & vbCrLf & _
-                "    Tp: " & Tp_Segundos.ToString & vbCrLf & _
-                "    Tc: " & Tc_Segundos.ToString & vbCrLf & _
-                "    Tb: " & Tb_Segundos.ToString & vbCrLf & _
-                "    Tr: " & Tr_Segundos.ToString & vbCrLf
+                "    Tp: " & Tp_Horas.ToString & vbCrLf & _
+                "    Tc: " & Tc_Horas.ToString & vbCrLf & _
+                "    Tb: " & Tb_Horas.ToString & vbCrLf & _
+                "    Tr: " & Tr_Horas.ToString & vbCrLf
 
             Me.ProgressBar2.Visible = True
             Me.ProgressBar2.Value = 0
@@ -448,8 +443,8 @@ Partial Public Class Form1
                 ' Triangular hydrograph: volume = peak × base / 2, so peak = 2·volume / base, and
                 ' 3600 turns the base time from hours to seconds. 100000 m³ over Tb = 1.565 gives
                 ' about 35.5 m³/s.
-                Gasto(NumRegistroShape) = (SumatoriaEntrada * 2) / (3600 * Tb_Segundos)
-                Escenarios(Escenario).Gasto = (SumatoriaEntrada * 2) / (3600 * Tb_Segundos)
+                Gasto(NumRegistroShape) = (SumatoriaEntrada * 2) / (3600 * Tb_Horas)
+                Escenarios(Escenario).Gasto = (SumatoriaEntrada * 2) / (3600 * Tb_Horas)
 
             Next
 
@@ -625,8 +620,8 @@ Partial Public Class Form1
         Dim PtoUTM As New PointType
         Dim PtoGeo As New PointType
         Dim val As Double
-        Dim NumAlto As String
-        Dim NumAncho As String
+        Dim Ncols As String
+        Dim Nrows As String
         Dim CoordX As String
         Dim CoordY As String
         Dim Tamano As String
@@ -657,10 +652,8 @@ Partial Public Class Form1
             NumColAlto = Int(AltoUTM / CellSize) + 1
         End If
 
-        ' NumAlto holds the column count and NumAncho the row count, matching ncols and nrows
-        ' below.
-        NumAlto = CStr(NumColAncho)
-        NumAncho = CStr(NumColAlto)
+        Ncols = CStr(NumColAncho)
+        Nrows = CStr(NumColAlto)
         CoordX = CStr(XLL)
         CoordY = CStr(YLL)
         Tamano = CStr(CellSize)
@@ -670,8 +663,8 @@ Partial Public Class Form1
         Dim num As Integer = FreeFile()
         FileOpen(num, HMSFolder & "\" & ArchivoSalida, OpenMode.Output)
 
-        PrintLine(num, "ncols         " & NumAlto)
-        PrintLine(num, "nrows         " & NumAncho)
+        PrintLine(num, "ncols         " & Ncols)
+        PrintLine(num, "nrows         " & Nrows)
         PrintLine(num, "xllcorner     " & CoordX)
         PrintLine(num, "yllcorner     " & CoordY)
         PrintLine(num, "cellsize      " & Tamano)
@@ -683,7 +676,7 @@ Partial Public Class Form1
         PtoPrueba.y = PtoGeo.y + CellSizeDeg * NumColAlto - CellSizeDeg / 2
         Dim col As Integer
 
-        For render As Integer = 1 To NumColAlto
+        For fila As Integer = 1 To NumColAlto
             For col = 1 To NumColAncho
                 val = Grid.GetZValue(PtoPrueba)
                 cadena = cadena & val & " "
@@ -707,31 +700,31 @@ Partial Public Class Form1
     ''' </summary>
     Public Function DefineCellSizeSHG(ByVal InitialCellSize As Double) As Integer
 
-        Dim Int2 As Integer
+        Dim TamanoCelda As Integer
 
         If InitialCellSize <= 20 Then
-            Int2 = 10
+            TamanoCelda = 10
         ElseIf 20 <= InitialCellSize And InitialCellSize < 50 Then
-            Int2 = 20
+            TamanoCelda = 20
         ElseIf 50 <= InitialCellSize And InitialCellSize < 100 Then
-            Int2 = 50
+            TamanoCelda = 50
         ElseIf 100 <= InitialCellSize And InitialCellSize < 200 Then
-            Int2 = 100
+            TamanoCelda = 100
         ElseIf 200 <= InitialCellSize And InitialCellSize < 500 Then
-            Int2 = 200
+            TamanoCelda = 200
         ElseIf 500 <= InitialCellSize And InitialCellSize < 1000 Then
-            Int2 = 500
+            TamanoCelda = 500
         ElseIf 1000 <= InitialCellSize And InitialCellSize < 2000 Then
-            Int2 = 1000
+            TamanoCelda = 1000
         ElseIf 2000 <= InitialCellSize And InitialCellSize < 5000 Then
-            Int2 = 2000
+            TamanoCelda = 2000
         ElseIf 5000 <= InitialCellSize And InitialCellSize < 10000 Then
-            Int2 = 5000
+            TamanoCelda = 5000
         ElseIf 10000 <= InitialCellSize Then
-            Int2 = 10000
+            TamanoCelda = 10000
         End If
 
-        Return Int2
+        Return TamanoCelda
 
     End Function
 
@@ -742,7 +735,6 @@ Partial Public Class Form1
 
         Dim Hora As Integer
         Dim Minuto As Integer
-        Dim Cadena As String
         Dim CadHora As String
         Dim CadMin As String
 
@@ -765,9 +757,7 @@ Partial Public Class Form1
         Else
             CadMin = CStr(Minuto)
         End If
-        Cadena = CadHora & CadMin
-
-        Return Cadena
+        Return CadHora & CadMin
 
     End Function
 

@@ -294,9 +294,7 @@ Partial Public Class Form1
 
     'Acerca de
     Private Sub AcercaDeWELTEZOInundaciónToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles AcercaDeWELTEZOInundaciónToolStripMenuItem.Click, ToolStripButton1.Click
-        Dim frm As Form
-        frm = AboutBox1
-        frm.ShowDialog()
+        AboutBox1.ShowDialog()
     End Sub
 
     'Abre ventana nueva, elimina bitmap y Borra textos

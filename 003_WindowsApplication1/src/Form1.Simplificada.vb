@@ -32,7 +32,7 @@ Partial Public Class Form1
             Else
                 Dim AME As New WELTEZO.HazardGrid.AMENormal
                 If AME.OpenRead(txtAME.Text) = True Then
-                    Select Case CType(AME, AMEGeneral).HazardType
+                    Select Case AME.HazardType
                         ' Only 24-hour and 6-hour accumulated rainfall hazards are accepted. Any
                         ' other hazard type adds a message.
                         Case TipoAmenaza.Lluvia_Acumulada_24hrs, TipoAmenaza.Lluvia_Acumulada_6hrs
@@ -405,7 +405,7 @@ Partial Public Class Form1
         Dim Caja As BoundingBox = BoundingBox.Null()
         ' The map extent starts empty and grows with the bounds of each selected layer that loads
         ' without errors.
-        Dim samples2Draw As Boolean = False
+        Dim topo2Draw As Boolean = False
         Dim Topo As New WELTEZO.FileTypes.ModTopo
 
         If optDibFExp.Checked = True Then
@@ -413,9 +413,9 @@ Partial Public Class Form1
             Salida = Topo.IniciaTopo(txtMDE.Text)
             If Salida.Count = 0 Then
                 Caja.JoinWith(Topo.GeneralHeader.ToBoundingBox)
-                samples2Draw = True
+                topo2Draw = True
             Else
-                samples2Draw = False
+                topo2Draw = False
                 MsgBox(String.Join(vbNewLine, Salida.ToArray()), MsgBoxStyle.Critical, My.Resources.errorsReadingTopo)
             End If
         End If
@@ -468,7 +468,7 @@ Partial Public Class Form1
 
 
         'REF: Dibujar la topografía
-        If optDibFExp.Checked = True And samples2Draw = True Then
+        If optDibFExp.Checked = True And topo2Draw = True Then
             ' Semi-transparent fills keep overlapping mesh and curve-number extents visible.
             Dim Col As Color = Color.FromArgb(64, 0, 64, 0)
             For k As Integer = 1 To Topo.NumMallas

@@ -489,16 +489,16 @@ Partial Public Class Form1
             End If
         End If
 
-        Dim numA As New AMENormal
+        Dim AMEResultado As New AMENormal
         ' Img is the scenario number used both for the extent and for the intensity grid.
         Dim Img As Integer = CInt(NumericUpDown1.Value)
 
         ' The result file stays open until the intensity grid is drawn, and it is closed at the
         ' end of the drawing block.
         If AmeCalculado Then
-            numA.OpenRead(nombreAMEFinal)
-            numA.ReadScenario(Img)
-            BBox.JoinWith(numA.CurrentScenarioGridHeader(1, 1).ToBoundingBox)
+            AMEResultado.OpenRead(nombreAMEFinal)
+            AMEResultado.ReadScenario(Img)
+            BBox.JoinWith(AMEResultado.CurrentScenarioGridHeader(1, 1).ToBoundingBox)
         End If
         '------------------------------------------
         ' Creamos la gráfica y definemos sus límites y dimensiones
@@ -572,25 +572,25 @@ Partial Public Class Form1
 
             If Tirante_rbtn.Checked Then
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Flood depth" Then
-                    Inten = numA.GetIntensityGRN(Img, 1, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 1, 1)
                 End If
             End If
 
             If VelMedia_rbtn.Checked Then
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Flow mean velocity" Then
-                    Inten = numA.GetIntensityGRN(Img, 1, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 1, 1)
                 ElseIf Trim(md.mvarIntensidades(1).Descripcion) = "Flow mean velocity" Then
-                    Inten = numA.GetIntensityGRN(Img, 2, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 2, 1)
                 End If
             End If
 
             If TiempoResid_rbtn.Checked Then
                 If Trim(md.mvarIntensidades(0).Descripcion) = "Residence time of the flood" Then
-                    Inten = numA.GetIntensityGRN(Img, 1, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 1, 1)
                 ElseIf Trim(md.mvarIntensidades(1).Descripcion) = "Residence time of the flood" Then
-                    Inten = numA.GetIntensityGRN(Img, 2, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 2, 1)
                 ElseIf Trim(md.mvarIntensidades(2).Descripcion) = "Residence time of the flood" Then
-                    Inten = numA.GetIntensityGRN(Img, 3, 1)
+                    Inten = AMEResultado.GetIntensityGRN(Img, 3, 1)
                 End If
             End If
 
@@ -598,8 +598,8 @@ Partial Public Class Form1
             ' is placed 2 pixels from the left and 20 above the bottom edge. The "scientific"
             ' format turns a frequency of 0.01 into "1.00E-02".
             GPicMapa.DibujaGRN(Inten, ColorStructure.DefaultStructure(128), 0)
-            GPicMapa.DibujaLetrero(numA.currentScenarioName & ", Frec=" & Format(numA.currentScenarioFrequency, "scientific"), 2, picMapa.Height - 20)
-            numA.Close()
+            GPicMapa.DibujaLetrero(AMEResultado.currentScenarioName & ", Frec=" & Format(AMEResultado.currentScenarioFrequency, "scientific"), 2, picMapa.Height - 20)
+            AMEResultado.Close()
         End If
 
         '------------------------------------------

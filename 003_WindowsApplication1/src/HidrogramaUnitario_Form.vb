@@ -75,7 +75,7 @@ Public Class HidrogramaUnitario_Form
         Dim curva2 As New ZedGraph.LineItem("")
         ' Cases are tested in order, so tc >= tb shades the whole triangle before the tp
         ' comparisons run.
-        Select Case CDbl(mvarTconcentracion)
+        Select Case mvarTconcentracion
             Case Is >= mvarTbase
                 curva2 = Hidrograma_zed.GraphPane.AddCurve("", xvals, yvals, _
                     System.Drawing.Color.CornflowerBlue, ZedGraph.SymbolType.None)

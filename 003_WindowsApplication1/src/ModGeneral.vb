@@ -3,7 +3,7 @@ Module ModGeneral
     Public RunCom As Boolean = False
     Public ArchivoDirecto As String = ""
     Public WinPrincipal As Form1
-    Public DirAplicacion As String = My.Computer.FileSystem.GetParentPath(Application.ExecutablePath.ToString)
+    Public DirAplicacion As String = My.Computer.FileSystem.GetParentPath(Application.ExecutablePath)
     Public Sub AgregarDatoLog(ByVal Mensaje As String)
         Dim Arch As Integer = FreeFile()
 
@@ -63,29 +63,29 @@ Module ModGeneral
         BuscaReemplaza = Cadena
     End Function
     Public Sub asignarRutasArchivoDat()
-        Dim DirGen As String
+        Dim ArchOrigen As String
         Dim resul As String = Nothing
         Dim lector As IO.StreamReader = Nothing
         Dim escribir As IO.StreamWriter = Nothing
-        Dim vs As String
-        Dim vt As String
+        Dim RutaApp As String
+        Dim ArchDat As String
 
         Try
 
-            vs = My.Application.Info.DirectoryPath
-            DirGen = My.Application.Info.DirectoryPath & "\System\MDF_CA_Gral.origen"
-            vt = My.Application.Info.DirectoryPath & "\System\MDF_CA_Gral.dat"
+            RutaApp = My.Application.Info.DirectoryPath
+            ArchOrigen = My.Application.Info.DirectoryPath & "\System\MDF_CA_Gral.origen"
+            ArchDat = My.Application.Info.DirectoryPath & "\System\MDF_CA_Gral.dat"
 
             ' Without the template the existing .dat is left untouched.
-            If Not My.Computer.FileSystem.FileExists(DirGen) Then
+            If Not My.Computer.FileSystem.FileExists(ArchOrigen) Then
                 Exit Sub
             End If
 
             ' From here on the old .dat is gone, even if opening the files fails.
-            If My.Computer.FileSystem.FileExists(vt) Then My.Computer.FileSystem.DeleteFile(vt)
+            If My.Computer.FileSystem.FileExists(ArchDat) Then My.Computer.FileSystem.DeleteFile(ArchDat)
             Try
-                lector = New IO.StreamReader(DirGen)
-                escribir = New IO.StreamWriter(vt)
+                lector = New IO.StreamReader(ArchOrigen)
+                escribir = New IO.StreamWriter(ArchDat)
             Catch ex As Exception
                 Throw
             End Try
@@ -93,7 +93,7 @@ Module ModGeneral
             Do
                 resul = lector.ReadLine
                 If resul Is Nothing Then Exit Do
-                resul = resul.Replace("~$~", vs)
+                resul = resul.Replace("~$~", RutaApp)
                 escribir.WriteLine(resul)
 
             Loop
