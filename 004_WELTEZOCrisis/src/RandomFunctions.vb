@@ -8,9 +8,4 @@ Namespace WELTEZO.RandomFunctions
         NodeterminisTsunami_mida
     End Enum
 
-    ''' <summary>A random variable described by its distribution.</summary>
-    Public Class VariableAleatoria
-        Public Tipo As TipoDistribucion
-    End Class
-
 End Namespace
