@@ -532,39 +532,39 @@ Public Class CtrlHecRas
 
         RaiseEvent Avance(Escenario - 1, mvarRecursos.LabelExtractingResults & " (" & mvarRecursos.Scenario & " " & Escenario & "/" & nEscenarios & ")")
 
-        For i11 = 1 To hecras.Geometry.nRiver
+        For contRio = 1 To hecras.Geometry.nRiver
 
-            For i22 = 1 To hecras.Geometry.nReach(i11)
+            For contReach = 1 To hecras.Geometry.nReach(contRio)
 
-                hecras.Geometry.nNode(i11, i22)
+                hecras.Geometry.nNode(contRio, contReach)
 
-                For i33 = 1 To hecras.Geometry.nNode(i11, i22)
+                For contNodo = 1 To hecras.Geometry.nNode(contRio, contReach)
 
-                    If mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz Is Nothing Then
-                        indexEmpty = i33
+                    If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz Is Nothing Then
+                        indexEmpty = contNodo
                         contEmpty += 1
                     Else
 
                         ' The points are rebuilt from LinePoint and Stat_Elev with the same skip
                         ' rule as CreaGeometria. Polygon problems here go to a message box instead
                         ' of the error list.
-                        mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz = ArmaXYZ(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint, mvarGeometria.Rio(i11).Reach(i22).RS(i33).Stat_Elev)
-                        mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt = ArmaXYZ_PT(mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz)
+                        mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz = ArmaXYZ(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Stat_Elev)
+                        mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt = ArmaXYZ_PT(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz)
 
-                        If (i33 > 1) Then
+                        If (contNodo > 1) Then
                             Dim ErrorPtos As String = ""
 
-                            If indexEmpty = i33 - 1 Then
-                                mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).XS_pt, mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt)
+                            If indexEmpty = contNodo - 1 Then
+                                mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).XS_pt, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt)
 
-                                If mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).RS_Polygono.IsComplex(ErrorPtos) Then
-                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((i33 - contEmpty - 1).ToString))
+                                If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).RS_Polygono.IsComplex(ErrorPtos) Then
+                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((contNodo - contEmpty - 1).ToString))
                                 End If
                             Else
-                                mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).XS_pt, mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt)
+                                mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).XS_pt, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt)
 
-                                If mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).RS_Polygono.IsComplex(ErrorPtos) Then
-                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((i33 - 1).ToString))
+                                If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).RS_Polygono.IsComplex(ErrorPtos) Then
+                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((contNodo - 1).ToString))
                                 End If
                             End If
 
@@ -573,19 +573,19 @@ Public Class CtrlHecRas
                         ' Perfil and EscenarioUnsteady are resized without Preserve only when too
                         ' small, which drops earlier scenarios. With a fixed nEscenarios this
                         ' happens only on the first scenario.
-                        If mvarGeometria.Rio(i11).Reach(i22).RS(i33).Perfil Is Nothing Then
-                            ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).Perfil(nEscenarios)
+                        If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Perfil Is Nothing Then
+                            ReDim mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Perfil(nEscenarios)
                         Else
-                            If UBound(mvarGeometria.Rio(i11).Reach(i22).RS(i33).Perfil) < nEscenarios Then
-                                ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).Perfil(nEscenarios)
+                            If UBound(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Perfil) < nEscenarios Then
+                                ReDim mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Perfil(nEscenarios)
                             End If
                         End If
 
-                        If mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady Is Nothing Then
-                            ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady(nEscenarios)
+                        If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).EscenarioUnsteady Is Nothing Then
+                            ReDim mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).EscenarioUnsteady(nEscenarios)
                         Else
-                            If UBound(mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady) < nEscenarios Then
-                                ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady(nEscenarios)
+                            If UBound(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).EscenarioUnsteady) < nEscenarios Then
+                                ReDim mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).EscenarioUnsteady(nEscenarios)
                             End If
                         End If
 
@@ -594,7 +594,7 @@ Public Class CtrlHecRas
                         ' nTiempos for the residence-time grid.
                         hecras.Output_GetProfiles(NumeroTiempos, UnsteadyProfiles)
 
-                        ReDim mvarGeometria.Rio(i11).Reach(i22).RS(i33).EscenarioUnsteady(Escenario).TiempoUnsteady(NumeroTiempos)
+                        ReDim mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).EscenarioUnsteady(Escenario).TiempoUnsteady(NumeroTiempos)
                         contEmpty = 0
 
                     End If
@@ -603,9 +603,9 @@ Public Class CtrlHecRas
                 ' A failure reading reach output ends the whole extraction with one error and
                 ' closes the simulator.
                 Try
-                    hecras.Output_ReachOutput(i11, i22, 1, 2, total, Letreros, Distancia, CotaAgua)
-                    hecras.Output_ReachOutput(i11, i22, 1, 4, total, Letreros, Distancia, CotaAgua)
-                    hecras.Output_ReachOutput(i11, i22, 1, 23, total, Letreros, Distancia, CotaAgua)
+                    hecras.Output_ReachOutput(contRio, contReach, 1, 2, total, Letreros, Distancia, CotaAgua)
+                    hecras.Output_ReachOutput(contRio, contReach, 1, 4, total, Letreros, Distancia, CotaAgua)
+                    hecras.Output_ReachOutput(contRio, contReach, 1, 23, total, Letreros, Distancia, CotaAgua)
 
                 Catch ex As Exception
                     Errors.Add(mvarRecursos.ErrorExtractingResults)
@@ -621,10 +621,10 @@ Public Class CtrlHecRas
                 Next
 
                 If FindTimeVariable Then
-                    mvarGeometria = ArmaTirantesUnsteady(i11, i22, Escenario, mvarGeometria)
-                    mvarGeometria = ArmaTirantesUnsteadyTiempo(i11, i22, Escenario, NumeroTiempos, mvarGeometria)
+                    mvarGeometria = ArmaTirantesUnsteady(contRio, contReach, Escenario, mvarGeometria)
+                    mvarGeometria = ArmaTirantesUnsteadyTiempo(contRio, contReach, Escenario, NumeroTiempos, mvarGeometria)
                 Else
-                    mvarGeometria = ArmaTirantesUnsteady(i11, i22, Escenario, mvarGeometria)
+                    mvarGeometria = ArmaTirantesUnsteady(contRio, contReach, Escenario, mvarGeometria)
                 End If
 
                 RaiseEvent Avance(Escenario - 1, mvarRecursos.LabelExtractingResultsEnds & " (" & mvarRecursos.Scenario & " " & Escenario & "/" & nEscenarios & ")")
@@ -747,53 +747,53 @@ Public Class CtrlHecRas
 
         RaiseEvent Avance(0, mvarRecursos.LabelExtractingResults)
 
-        For i11 = 1 To hecras.Geometry.nRiver
+        For contRio = 1 To hecras.Geometry.nRiver
 
-            For i22 = 1 To hecras.Geometry.nReach(i11)
+            For contReach = 1 To hecras.Geometry.nReach(contRio)
 
-                For i33 = 1 To hecras.Geometry.nNode(i11, i22)
+                For contNodo = 1 To hecras.Geometry.nNode(contRio, contReach)
 
-                    If mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz Is Nothing Then
-                        indexEmpty = i33
+                    If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz Is Nothing Then
+                        indexEmpty = contNodo
                         contEmpty += 1
                     Else
 
-                        mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz = ArmaXYZ(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint, mvarGeometria.Rio(i11).Reach(i22).RS(i33).Stat_Elev)
-                        mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt = ArmaXYZ_PT(mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_xyz)
+                        mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz = ArmaXYZ(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Stat_Elev)
+                        mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt = ArmaXYZ_PT(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_xyz)
 
-                        If (i33 > 1) Then
+                        If (contNodo > 1) Then
                             Dim ErrorPtos As String = ""
 
-                            If indexEmpty = i33 - 1 Then
-                                mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).XS_pt, mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt)
+                            If indexEmpty = contNodo - 1 Then
+                                mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).XS_pt, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt)
 
-                                If mvarGeometria.Rio(i11).Reach(i22).RS(i33 - contEmpty - 1).RS_Polygono.IsComplex(ErrorPtos) Then
-                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((i33 - contEmpty - 1).ToString))
+                                If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - contEmpty - 1).RS_Polygono.IsComplex(ErrorPtos) Then
+                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((contNodo - contEmpty - 1).ToString))
                                 End If
                             Else
-                                mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).XS_pt, mvarGeometria.Rio(i11).Reach(i22).RS(i33).XS_pt)
+                                mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).RS_Polygono = ArmaPoligono(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).XS_pt, mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).XS_pt)
 
-                                If mvarGeometria.Rio(i11).Reach(i22).RS(i33 - 1).RS_Polygono.IsComplex(ErrorPtos) Then
-                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((i33 - 1).ToString))
+                                If mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo - 1).RS_Polygono.IsComplex(ErrorPtos) Then
+                                    MsgBox(ErrorPtos, MsgBoxStyle.OkOnly, mvarRecursos((contNodo - 1).ToString))
                                 End If
                             End If
 
                         End If
 
                         ' A fresh Perfil array per node replaces results from any earlier run.
-                        mvarGeometria.Rio(i11).Reach(i22).RS(i33).Perfil = New RSResults(nTotalProfiles) {}
+                        mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Perfil = New RSResults(nTotalProfiles) {}
 
                         contEmpty = 0
 
                     End If
                 Next
 
-                For i44 = 1 To nTotalProfiles
+                For contPerfil = 1 To nTotalProfiles
 
                     Try
-                        hecras.Output_ReachOutput(i11, i22, i44, 2, total, Letreros, Distancia, CotaAgua)
-                        hecras.Output_ReachOutput(i11, i22, i44, 4, total, Letreros, Distancia, CotaAgua)
-                        hecras.Output_ReachOutput(i11, i22, i44, 23, total, Letreros, Distancia, CotaAgua)
+                        hecras.Output_ReachOutput(contRio, contReach, contPerfil, 2, total, Letreros, Distancia, CotaAgua)
+                        hecras.Output_ReachOutput(contRio, contReach, contPerfil, 4, total, Letreros, Distancia, CotaAgua)
+                        hecras.Output_ReachOutput(contRio, contReach, contPerfil, 23, total, Letreros, Distancia, CotaAgua)
 
                     Catch ex As Exception
                         Errors.Add(mvarRecursos.ErrorExtractingResults)
@@ -801,7 +801,7 @@ Public Class CtrlHecRas
                         Return Errors
                     End Try
 
-                    mvarGeometria = ArmaTirantes(i11, i22, i44, mvarGeometria)
+                    mvarGeometria = ArmaTirantes(contRio, contReach, contPerfil, mvarGeometria)
                 Next
 
             Next
@@ -965,7 +965,7 @@ Public Class CtrlHecRas
         Dim cont As Boolean = False
         Dim i As Integer = 1
 
-        Dim FlowLateral As Integer = 0
+        Dim DSS As Integer = 0
         Dim despues As Integer = 0
 
         Do While i < colcntr.Count And cont = False
@@ -1001,18 +1001,18 @@ Public Class CtrlHecRas
 
         i = nd
         cont = False
-        FlowLateral = 0
+        DSS = 0
         Do While Not cont And i <= CondFrontera
             If Mid(colcntr.Item(i - 1), 1, 3) = "DSS" Then
-                ' FlowLateral is the line just before the block's first line starting with "DSS".
+                ' DSS is the line just before the block's first line starting with "DSS".
                 ' If there is none it stays 0, and the copy loop below writes nothing.
-                FlowLateral = i - 1
+                DSS = i - 1
                 cont = True
             End If
             i += 1
         Loop
 
-        For j = nd To FlowLateral
+        For j = nd To DSS
             If Mid(colcntr.Item(j - 1), 1, 16) = "Flow Hydrograph=" Then
                 fich2.WriteLine("Flow Hydrograph= 0 ")
             Else
@@ -1029,7 +1029,7 @@ Public Class CtrlHecRas
         fich2.WriteLine("Use Fixed Start Time=False")
 
         cont = False
-        i = FlowLateral + 1
+        i = DSS + 1
         Do While Not cont And i <= CondFrontera
             If Mid(colcntr.Item(i - 1), 1, 22) = "Fixed Start Date/Time=" Then
                 despues = i
@@ -1133,13 +1133,13 @@ Public Class CtrlHecRas
         Dim colnombredatum As New ArrayList
 
         Dim DSS As Integer = 0
-        Dim FlowLateral As Integer = 0
+        Dim despues As Integer = 0
 
 
-        For i11 = 1 To hecras.Geometry.nRiver
+        For contRio = 1 To hecras.Geometry.nRiver
 
             Datum = Nothing
-            hecras.Geometry_GetNodes(i11, 1, nnodos, Datum, DatumRS)
+            hecras.Geometry_GetNodes(contRio, 1, nnodos, Datum, DatumRS)
 
             colnombredatum.Add(Trim(Datum.GetValue(1)))
         Next
@@ -1180,9 +1180,9 @@ Public Class CtrlHecRas
 
         Dim fich2 As New StreamWriter(mvarUnsteadyFlow)
 
-        Dim AR1 As Integer = 0
-        Dim AR2 As Integer = 0
-        Dim AR3 As Integer = 0
+        Dim PrimeraLinea As Integer = 0
+        Dim UltimaLinea As Integer = 0
+        Dim nFijas As Integer = 0
         Dim cont1RS As Boolean = True
         Dim contfich As Integer = 4
 
@@ -1192,7 +1192,7 @@ Public Class CtrlHecRas
         fich2.WriteLine(colcntr.Item(1))
         fich2.WriteLine(colcntr.Item(2))
 
-        AR1 = 0
+        PrimeraLinea = 0
         Do While cont1RS = True
             If Mid(colcntr.Item(contfich - 1), 1, 17) = "Initial Flow Loc=" Then
                 fich2.WriteLine(colcntr.Item(contfich - 1))
@@ -1205,27 +1205,27 @@ Public Class CtrlHecRas
         For fijos = 1 To MatrizContornos.GetLength(1)
 
 
-            AR1 = MatrizContornos(0, fijos - 1)
+            PrimeraLinea = MatrizContornos(0, fijos - 1)
 
             If fijos < MatrizContornos.GetLength(1) Then
                 ' Each block runs from its header to the line before the next header; the last
                 ' block runs to the end of the file.
-                AR2 = MatrizContornos(0, fijos) - 1
+                UltimaLinea = MatrizContornos(0, fijos) - 1
             ElseIf fijos = MatrizContornos.GetLength(1) Then
-                AR2 = colcntr.Count
+                UltimaLinea = colcntr.Count
             End If
 
             If MatrizContornos(1, fijos - 1) = "Fija" Then
-                AR3 += 1 'para recuperar nombres DSS
-                For j = AR1 To AR2
+                nFijas += 1 'para recuperar nombres DSS
+                For j = PrimeraLinea To UltimaLinea
                     fich2.WriteLine(colcntr.Item(j - 1))
                 Next
 
             ElseIf MatrizContornos(1, fijos - 1) = "NoFija" Then
                 Dim cont As Boolean = False
-                i = AR1
+                i = PrimeraLinea
                 DSS = 0
-                Do While Not cont And i <= AR2
+                Do While Not cont And i <= UltimaLinea
                     If Mid(colcntr.Item(i - 1), 1, 3) = "DSS" Then
                         DSS = i - 1
                         cont = True
@@ -1233,7 +1233,7 @@ Public Class CtrlHecRas
                     i += 1
                 Loop
 
-                For j = AR1 To DSS
+                For j = PrimeraLinea To DSS
                     If Mid(colcntr.Item(j - 1), 1, 16) = "Flow Hydrograph=" Then
                         fich2.WriteLine("Flow Hydrograph= 0 ")
                     Else
@@ -1242,24 +1242,24 @@ Public Class CtrlHecRas
                 Next
 
                 fich2.WriteLine("DSS File=" & ResultHMSDSSFile)
-                ' fijos - AR3 - 1 counts only the NoFija blocks seen so far. For blocks Fija,
+                ' fijos - nFijas - 1 counts only the NoFija blocks seen so far. For blocks Fija,
                 ' NoFija, Fija, NoFija, the two NoFija blocks use paths 0 and 1.
-                fich2.WriteLine("DSS Path=" & MatrizResultHMSDSSPath(1, fijos - AR3 - 1))
+                fich2.WriteLine("DSS Path=" & MatrizResultHMSDSSPath(1, fijos - nFijas - 1))
                 fich2.WriteLine("Use DSS=True")
                 fich2.WriteLine("CWMS InputPosition= 0 ")
                 fich2.WriteLine("Use Fixed Start Time=False")
 
                 cont = False
                 i = DSS + 1
-                Do While Not cont And i <= AR2
+                Do While Not cont And i <= UltimaLinea
                     If Mid(colcntr.Item(i - 1), 1, 22) = "Fixed Start Date/Time=" Then
-                        FlowLateral = i
+                        despues = i
                         cont = True
                     End If
                     i += 1
                 Loop
 
-                For j = FlowLateral To AR2
+                For j = despues To UltimaLinea
                     fich2.WriteLine(colcntr.Item(j - 1))
                 Next
 
@@ -2644,21 +2644,21 @@ Public Class CtrlHecRas
         Dim miny As Double = 1.0E+20
         Dim maxy As Double = -1.0E+20
 
-        For i11 = 1 To hecras.Geometry.nRiver
-            For i22 = 1 To hecras.Geometry.nReach(i11)
-                For i33 = 1 To hecras.Geometry.nNode(i11, i22)
+        For contRio = 1 To hecras.Geometry.nRiver
+            For contReach = 1 To hecras.Geometry.nReach(contRio)
+                For contNodo = 1 To hecras.Geometry.nNode(contRio, contReach)
 
                     If Method <> "HMS" Then
                         Dim prof As Integer = hecras.SteadyFlow_nProfile
                     End If
 
-                    For i44 = 1 To hecras.Geometry.NodeCutLine_nPoints(i11, i22, i33)
-                        If Not mvarGeometria.Rio(i11).Reach(i22).RS(i33).Stat_Elev Is Nothing Then
-                            minx = Math.Min(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint(i44, 0), minx)
-                            miny = Math.Min(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint(i44, 1), miny)
+                    For contPto = 1 To hecras.Geometry.NodeCutLine_nPoints(contRio, contReach, contNodo)
+                        If Not mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).Stat_Elev Is Nothing Then
+                            minx = Math.Min(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint(contPto, 0), minx)
+                            miny = Math.Min(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint(contPto, 1), miny)
 
-                            maxx = Math.Max(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint(i44, 0), maxx)
-                            maxy = Math.Max(mvarGeometria.Rio(i11).Reach(i22).RS(i33).LinePoint(i44, 1), maxy)
+                            maxx = Math.Max(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint(contPto, 0), maxx)
+                            maxy = Math.Max(mvarGeometria.Rio(contRio).Reach(contReach).RS(contNodo).LinePoint(contPto, 1), maxy)
 
                         End If
 
