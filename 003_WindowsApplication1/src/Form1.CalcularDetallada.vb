@@ -122,14 +122,7 @@ Partial Public Class Form1
                         TXTError.Add(My.Resources.errorCoefVar)
                         MsgBox(My.Resources.errorCoefVar, MsgBoxStyle.Critical, My.Resources.processEndWithErrors)
 
-                        ToolStrip1.Enabled = True
-                        MenuStrip1.Enabled = True
-                        lblAvances.Visible = False
-                        ProgressBar1.Visible = False
-                        ProgressBar2.Visible = False
-                        btnCalcularDet.Enabled = True
-                        btnCancelarDet.Enabled = False
-                        cmdDibujarPend.Enabled = True
+                        DevuelveControles()
                         Exit Sub
 
                     End If
@@ -137,14 +130,7 @@ Partial Public Class Form1
                     TXTError.Add(My.Resources.processCanceled)
                     MsgBox(My.Resources.processCanceled, MsgBoxStyle.Critical, "")
 
-                    ToolStrip1.Enabled = True
-                    MenuStrip1.Enabled = True
-                    lblAvances.Visible = False
-                    ProgressBar1.Visible = False
-                    ProgressBar2.Visible = False
-                    btnCalcularDet.Enabled = True
-                    btnCancelarDet.Enabled = False
-                    cmdDibujarPend.Enabled = True
+                    DevuelveControles()
                     Exit Sub
 
 
@@ -383,14 +369,7 @@ Partial Public Class Form1
                         MessageBox.Show(My.Resources.noRunFile, My.Application.Info.AssemblyName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                     End If
                     ame.Close()
-                    ToolStrip1.Enabled = True
-                    MenuStrip1.Enabled = True
-                    lblAvances.Visible = False
-                    ProgressBar1.Visible = False
-                    ProgressBar2.Visible = False
-                    btnCalcularDet.Enabled = True
-                    btnCancelarDet.Enabled = False
-                    cmdDibujarPend.Enabled = True
+                    DevuelveControles()
                     Exit Sub
                 End If
 
@@ -759,14 +738,7 @@ Partial Public Class Form1
                     Next
                     MsgBox(MessageBoxText, MsgBoxStyle.Critical, My.Resources.processEndWithErrors)
 
-                    ToolStrip1.Enabled = True
-                    MenuStrip1.Enabled = True
-                    lblAvances.Visible = False
-                    ProgressBar1.Visible = False
-                    ProgressBar2.Visible = False
-                    btnCalcularDet.Enabled = True
-                    btnCancelarDet.Enabled = False
-                    cmdDibujarPend.Enabled = True
+                    DevuelveControles()
                     Exit Sub
                 End If
 
@@ -891,6 +863,21 @@ Partial Public Class Form1
         End If
 
 
+    End Sub
+
+    ''' <summary>
+    ''' Gives the toolbar, menu and buttons back and hides the progress, for a run that ends
+    ''' early.
+    ''' </summary>
+    Private Sub DevuelveControles()
+        ToolStrip1.Enabled = True
+        MenuStrip1.Enabled = True
+        lblAvances.Visible = False
+        ProgressBar1.Visible = False
+        ProgressBar2.Visible = False
+        btnCalcularDet.Enabled = True
+        btnCancelarDet.Enabled = False
+        cmdDibujarPend.Enabled = True
     End Sub
 
 #End Region
